@@ -1,0 +1,123 @@
+Partial Public Class frmTrasmetti
+    Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
+
+#Region "Gestione Form"
+    Private Sub frmTrasmetti_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+
+        WorkDirectory = Application.StartupPath
+        SysDlcDirectory = WorkDirectory + "\Sys_Dlc"
+        Me.Icon = SceltaIconaForm()
+
+        ' Reload rereads the persisted values, so any unsaved in-memory setting changes are
+        ' discarded before the controls are filled.
+        My.Settings.Reload()
+
+        ' Exactly one language item is checked only when LinguaPC is 0 to 3. Any other value
+        ' leaves all four unchecked.
+        tsmItaliano.Checked = My.Settings.LinguaPC = 0
+        tsmInglese.Checked = My.Settings.LinguaPC = 1
+        tsmPolacco.Checked = My.Settings.LinguaPC = 2
+        tsmTedesco.Checked = My.Settings.LinguaPC = 3
+
+        ' Theme numbers 0 and 2 to 7 pick their own palette. Case Else covers 1 and any unknown
+        ' stored value, falling back to Office2010Silver with index 1. The last argument always
+        ' equals the theme number that was applied.
+        Select Case My.Settings.Tema
+            Case 0
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Blue
+                UpdateCollapsedSizing(True, False, False, False, False, False, False, False, 0)
+            Case 2
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Black
+                UpdateCollapsedSizing(False, False, True, False, False, False, False, False, 2)
+            Case 3
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleOrange
+                UpdateCollapsedSizing(False, False, False, True, False, False, False, False, 3)
+            Case 4
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparklePurple
+                UpdateCollapsedSizing(False, False, False, False, True, False, False, False, 4)
+            Case 5
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleBlue
+                UpdateCollapsedSizing(False, False, False, False, False, True, False, False, 5)
+            Case 6
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalSystem
+                UpdateCollapsedSizing(False, False, False, False, False, False, True, False, 6)
+            Case 7
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalOffice2003
+                UpdateCollapsedSizing(False, False, False, False, False, False, False, True, 7)
+            Case Else
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Silver
+                UpdateCollapsedSizing(False, True, False, False, False, False, False, False, 1)
+        End Select
+
+        AggiornaLingua(True)
+        CercaTerminali(False, cmbTerminali.Text)
+        ' A saved index larger than the item count makes SelectedIndex throw, and -1 clears the
+        ' selection.
+        tscPortaComPc.SelectedIndex = My.Settings.PortaComPC
+        tscIcone.SelectedIndex = My.Settings.Icone
+        ' When VERSIONE_PROGRAMMA is not 0, the saved PLC_Term value is ignored and PLC mode is
+        ' forced.
+        rbModeTERM.Checked = If(VERSIONE_PROGRAMMA = 0, My.Settings.PLC_Term, False)
+        ' This must follow the previous line because it reads the Checked state set there.
+        rbModePLC.Checked = If(VERSIONE_PROGRAMMA = 0, Not rbModeTERM.Checked, True)
+        rbVersRidotta.Checked = My.Settings.VersioneRidotta
+        ' This runs after rbVersRidotta is set, so exactly one of the pair ends up checked.
+        rbVersCompleta.Checked = Not rbVersRidotta.Checked
+        chkGTS.Checked = My.Settings.GTS
+        tscBaudRateOnLine.SelectedIndex = My.Settings.BaudRateOnLine
+        tsmFastLoadPages.Checked = My.Settings.FastLoadPages
+        tsmAutoControlloPagine.Checked = My.Settings.AutoCheckPages
+
+        'Chiusura PopUp Iniziale
+        My.Forms.frmSplashScreen.Close()
+        AggiornaStatusStripMain()
+        FlgTx = 2
+        tsbApri.Enabled = VERSIONE_PROGRAMMA = 0
+        tsmApri.Enabled = VERSIONE_PROGRAMMA = 0
+        rbModeTERM.Enabled = VERSIONE_PROGRAMMA = 0
+        rbModeTERM.Visible = VERSIONE_PROGRAMMA = 0
+        chkGTS.Visible = VERSIONE_PROGRAMMA = 0
+
+        ' Version 1 derives the file from the terminal model. Every other version restores the
+        ' last opened path, even an empty one.
+        Select Case VERSIONE_PROGRAMMA
+            Case 1
+                AggiornaNomeApply()
+            Case Else
+                NomeFileApply = My.Settings.DirectoryApri
+                lblNomeFile.Text = NomeFileApply
+                lblNomeFile.BackColor = Color.White
+        End Select
+
+    End Sub
+
+    ''' <summary>
+    ''' Closing blocks the UI thread until the transfer thread has ended.
+    ''' </summary>
+    Private Sub frmTrasmetti_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If ThreadTx IsNot Nothing Then
+            ThreadTx.Join()
+        End If
+    End Sub
+
+    Private Sub btnAnnulla_Click(sender As System.Object, e As System.EventArgs) Handles btnAnnulla.Click
+        ' This only raises the flag. Nothing is stopped here.
+        FlgAnnulla = True
+    End Sub
+
+    Private Sub AggiornaNomeApply()
+        ' This builds the same folder as SysDlcDirectory, so both depend on WorkDirectory being
+        ' set first in Load.
+        NomeFileApply = WorkDirectory + "\Sys_Dlc"
+        If cmbTerminali.Text = "KS_483" Then
+            NomeFileApply += "\KS_483\user_KS483.s20"
+        Else
+            NomeFileApply += "\KS_412B\user_KS412B.s20"
+        End If
+        lblNomeFile.Text = NomeFileApply
+        lblNomeFile.BackColor = Color.White
+    End Sub
+
+#End Region
+
+End Class
