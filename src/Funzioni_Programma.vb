@@ -10,15 +10,15 @@ Module Funzioni_Programma
         '-------------------------------
         Select Case My.Settings.LinguaPC
             Case 0 '  'Italiano
-                Path = WorkDirectory + "\Languages\Italiano.txt"
+                Path = WorkDirectory + "/Languages/Italiano.txt"
             Case 1 '  'Inglese
-                Path = WorkDirectory + "\Languages\Inglese.txt"
+                Path = WorkDirectory + "/Languages/Inglese.txt"
             Case 2 '  'Polacco
-                Path = WorkDirectory + "\Languages\Polacco.txt"
+                Path = WorkDirectory + "/Languages/Polacco.txt"
             ' Every value above 2 selects German. The flag image below is set only for 3, so other
             ' values keep the previous flag.
             Case Else  'Tedesco
-                Path = WorkDirectory + "\Languages\Tedesco.txt"
+                Path = WorkDirectory + "/Languages/Tedesco.txt"
         End Select
         '-------------------------------
         If Not System.IO.File.Exists(Path) Then
@@ -156,55 +156,55 @@ Module Funzioni_Programma
                     ' 0 selects 32-pixel icons; any other value selects 16. The scaling size is
                     ' set first so the images loaded next are drawn at the matching size.
                     .MenuStripMain.ImageScalingSize = New Size(32, 32)
-                    Txt = "\Resources\Icone_32"
+                    Txt = "/Resources/Icone_32"
                 Else
                     .MenuStripMain.ImageScalingSize = New Size(16, 16)
-                    Txt = "\Resources\Icone_16"
+                    Txt = "/Resources/Icone_16"
                 End If
 
                 ' Image.FromFile keeps each PNG open for the lifetime of the image. The first
                 ' missing file throws and stops the loop, which leaves a mix of new and old icons.
-                .tsmFile.Image = Image.FromFile(WorkDirectory + Txt + "\File.png")
-                .tsmApri.Image = Image.FromFile(WorkDirectory + Txt + "\Apri.png")
-                .tsmSetDefault.Image = Image.FromFile(WorkDirectory + Txt + "\SetDef.png")
-                .tsmPT100Default.Image = Image.FromFile(WorkDirectory + Txt + "\SetDef.png")
-                .tsmEsci.Image = Image.FromFile(WorkDirectory + Txt + "\Esci.png")
+                .tsmFile.Image = Image.FromFile(WorkDirectory + Txt + "/File.png")
+                .tsmApri.Image = Image.FromFile(WorkDirectory + Txt + "/Apri.png")
+                .tsmSetDefault.Image = Image.FromFile(WorkDirectory + Txt + "/SetDef.png")
+                .tsmPT100Default.Image = Image.FromFile(WorkDirectory + Txt + "/SetDef.png")
+                .tsmEsci.Image = Image.FromFile(WorkDirectory + Txt + "/Esci.png")
 
-                .tsmProgetto.Image = Image.FromFile(WorkDirectory + Txt + "\Progetto.png")
-                .tsmInviaApplicazione.Image = Image.FromFile(WorkDirectory + Txt + "\TxAppli.png")
-                .tsmTrasmettiPagine.Image = Image.FromFile(WorkDirectory + Txt + "\TxPagine.png")
-                .tsmTrasmettiPLC.Image = Image.FromFile(WorkDirectory + Txt + "\TxPLC.png")
-                .tsmTrasmettiFont.Image = Image.FromFile(WorkDirectory + Txt + "\TxAuto.png")
-                .tsmAggiornaBoot.Image = Image.FromFile(WorkDirectory + Txt + "\TxBoot.png")
-                .tsmAggiornaSistemaOperativo.Image = Image.FromFile(WorkDirectory + Txt + "\TxSys.png")
+                .tsmProgetto.Image = Image.FromFile(WorkDirectory + Txt + "/Progetto.png")
+                .tsmInviaApplicazione.Image = Image.FromFile(WorkDirectory + Txt + "/TxAppli.png")
+                .tsmTrasmettiPagine.Image = Image.FromFile(WorkDirectory + Txt + "/TxPagine.png")
+                .tsmTrasmettiPLC.Image = Image.FromFile(WorkDirectory + Txt + "/TxPLC.png")
+                .tsmTrasmettiFont.Image = Image.FromFile(WorkDirectory + Txt + "/TxAuto.png")
+                .tsmAggiornaBoot.Image = Image.FromFile(WorkDirectory + Txt + "/TxBoot.png")
+                .tsmAggiornaSistemaOperativo.Image = Image.FromFile(WorkDirectory + Txt + "/TxSys.png")
 
-                .tsmOpzioni.Image = Image.FromFile(WorkDirectory + Txt + "\Opzioni.png")
+                .tsmOpzioni.Image = Image.FromFile(WorkDirectory + Txt + "/Opzioni.png")
 
-                .tsmTema.Image = Image.FromFile(WorkDirectory + Txt + "\Temi.png")
-                .tsmTemaOffice2010Blue.Image = Image.FromFile(WorkDirectory + Txt + "\Blue.png")
-                .tsmTemaOffice2010Silver.Image = Image.FromFile(WorkDirectory + Txt + "\Silver.png")
-                .tsmTemaOffice2010Black.Image = Image.FromFile(WorkDirectory + Txt + "\Black.png")
-                .tsmTemaSparkleOrange.Image = Image.FromFile(WorkDirectory + Txt + "\DarkOran.png")
-                .tsmTemaSparklePurple.Image = Image.FromFile(WorkDirectory + Txt + "\DarkPurp.png")
-                .tsmTemaSparkleBlue.Image = Image.FromFile(WorkDirectory + Txt + "\DarkBlue.png")
-                .tsmTemaProfessionalSystem.Image = Image.FromFile(WorkDirectory + Txt + "\System.png")
-                .tsmTemaProfessionalOffice2003.Image = Image.FromFile(WorkDirectory + Txt + "\Profes.png")
+                .tsmTema.Image = Image.FromFile(WorkDirectory + Txt + "/Temi.png")
+                .tsmTemaOffice2010Blue.Image = Image.FromFile(WorkDirectory + Txt + "/Blue.png")
+                .tsmTemaOffice2010Silver.Image = Image.FromFile(WorkDirectory + Txt + "/Silver.png")
+                .tsmTemaOffice2010Black.Image = Image.FromFile(WorkDirectory + Txt + "/Black.png")
+                .tsmTemaSparkleOrange.Image = Image.FromFile(WorkDirectory + Txt + "/DarkOran.png")
+                .tsmTemaSparklePurple.Image = Image.FromFile(WorkDirectory + Txt + "/DarkPurp.png")
+                .tsmTemaSparkleBlue.Image = Image.FromFile(WorkDirectory + Txt + "/DarkBlue.png")
+                .tsmTemaProfessionalSystem.Image = Image.FromFile(WorkDirectory + Txt + "/System.png")
+                .tsmTemaProfessionalOffice2003.Image = Image.FromFile(WorkDirectory + Txt + "/Profes.png")
 
-                .tsmLinguaPC.Image = Image.FromFile(WorkDirectory + Txt + "\LinguaPC.png")
-                .tsmItaliano.Image = Image.FromFile(WorkDirectory + Txt + "\Italiano.png")
-                .tsmInglese.Image = Image.FromFile(WorkDirectory + Txt + "\Inglese.png")
-                .tsmPolacco.Image = Image.FromFile(WorkDirectory + Txt + "\Polacco.png")
-                .tsmTedesco.Image = Image.FromFile(WorkDirectory + Txt + "\Tedesco.png")
-                .tsmPortaComPc.Image = Image.FromFile(WorkDirectory + Txt + "\PortaCOM.png")
+                .tsmLinguaPC.Image = Image.FromFile(WorkDirectory + Txt + "/LinguaPC.png")
+                .tsmItaliano.Image = Image.FromFile(WorkDirectory + Txt + "/Italiano.png")
+                .tsmInglese.Image = Image.FromFile(WorkDirectory + Txt + "/Inglese.png")
+                .tsmPolacco.Image = Image.FromFile(WorkDirectory + Txt + "/Polacco.png")
+                .tsmTedesco.Image = Image.FromFile(WorkDirectory + Txt + "/Tedesco.png")
+                .tsmPortaComPc.Image = Image.FromFile(WorkDirectory + Txt + "/PortaCOM.png")
 
-                .tsmIcone.Image = Image.FromFile(WorkDirectory + Txt + "\Icone.png")
-                .tsmBaudRateOnLine.Image = Image.FromFile(WorkDirectory + Txt + "\BaudOnl.png")
+                .tsmIcone.Image = Image.FromFile(WorkDirectory + Txt + "/Icone.png")
+                .tsmBaudRateOnLine.Image = Image.FromFile(WorkDirectory + Txt + "/BaudOnl.png")
 
-                .tsmQuestion.Image = Image.FromFile(WorkDirectory + Txt + "\Help.png")
-                .tsmHelp.Image = Image.FromFile(WorkDirectory + Txt + "\Help.png")
-                .tsmInfo.Image = Image.FromFile(WorkDirectory + Txt + "\Info.png")
+                .tsmQuestion.Image = Image.FromFile(WorkDirectory + Txt + "/Help.png")
+                .tsmHelp.Image = Image.FromFile(WorkDirectory + Txt + "/Help.png")
+                .tsmInfo.Image = Image.FromFile(WorkDirectory + Txt + "/Info.png")
 
-                .tsmControlloPagine.Image = Image.FromFile(WorkDirectory + Txt + "\BaudOnl.png")
+                .tsmControlloPagine.Image = Image.FromFile(WorkDirectory + Txt + "/BaudOnl.png")
 
             End With
 
@@ -230,7 +230,7 @@ Module Funzioni_Programma
     ''' </summary>
     Public Function CercaTerminali(ByVal FlgLeggiConfig As Boolean, ByVal TerminaleScelto As String) As Boolean
         Dim PathFile As String
-        PathFile = WorkDirectory & "\Resources\Terminal.cfg"
+        PathFile = WorkDirectory & "/Resources/Terminal.cfg"
 
         If Not System.IO.File.Exists(PathFile) Then
             MessageBox.Show(ResourcesLang(109) & PathFile & " " & ResourcesLang(110), ResourcesLang(111), MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -1,8 +1,8 @@
 Partial Class frmTrasmetti
     Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
 
-    Private TerminalePLC As New Dictionary(Of String, Boolean)
-    Private TerminaleARM As New Dictionary(Of String, Boolean)
+    Friend TerminalePLC As New Dictionary(Of String, Boolean)
+    Friend TerminaleARM As New Dictionary(Of String, Boolean)
 
     Public Sub New()
         InitializeComponent()

@@ -5,7 +5,7 @@ Partial Public Class frmTrasmetti
     Private Sub frmTrasmetti_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         WorkDirectory = Application.StartupPath
-        SysDlcDirectory = WorkDirectory + "\Sys_Dlc"
+        SysDlcDirectory = WorkDirectory + "/Sys_Dlc"
         Me.Icon = SceltaIconaForm()
 
         ' Reload rereads the persisted values, so any unsaved in-memory setting changes are
@@ -105,14 +105,32 @@ Partial Public Class frmTrasmetti
         FlgAnnulla = True
     End Sub
 
+    ''' <summary>
+    ''' Checks the menu item of the applied theme, stores its number and refreshes the status strip.
+    ''' </summary>
+    Private Sub UpdateCollapsedSizing(ByVal Blue As Boolean, ByVal Silver As Boolean, ByVal Black As Boolean, ByVal Orange As Boolean, _
+                                      ByVal Purple As Boolean, ByVal SparkleBlue As Boolean, ByVal Sistema As Boolean, ByVal Office2003 As Boolean, ByVal Tema As Integer)
+        tsmTemaOffice2010Blue.Checked = Blue
+        tsmTemaOffice2010Silver.Checked = Silver
+        tsmTemaOffice2010Black.Checked = Black
+        tsmTemaSparkleOrange.Checked = Orange
+        tsmTemaSparklePurple.Checked = Purple
+        tsmTemaSparkleBlue.Checked = SparkleBlue
+        tsmTemaProfessionalSystem.Checked = Sistema
+        tsmTemaProfessionalOffice2003.Checked = Office2003
+        My.Settings.Tema = Tema
+        ' At start the texts are not loaded yet; Load refreshes the strip after AggiornaLingua.
+        If ResourcesLang IsNot Nothing Then AggiornaStatusStripMain()
+    End Sub
+
     Private Sub AggiornaNomeApply()
         ' This builds the same folder as SysDlcDirectory, so both depend on WorkDirectory being
         ' set first in Load.
-        NomeFileApply = WorkDirectory + "\Sys_Dlc"
+        NomeFileApply = WorkDirectory + "/Sys_Dlc"
         If cmbTerminali.Text = "KS_483" Then
-            NomeFileApply += "\KS_483\user_KS483.s20"
+            NomeFileApply += "/KS_483/user_KS483.s20"
         Else
-            NomeFileApply += "\KS_412B\user_KS412B.s20"
+            NomeFileApply += "/KS_412B/user_KS412B.s20"
         End If
         lblNomeFile.Text = NomeFileApply
         lblNomeFile.BackColor = Color.White

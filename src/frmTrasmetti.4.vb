@@ -13,10 +13,6 @@ Partial Public Class frmTrasmetti
 
     'Costanti di ritardo
 
-    'Costanti di comportamento Stm
-    Private Const LOAD_LEN As Integer = 128
-    Private Const STM_NAK As Integer = 31
-
     Private Const DELAY_SHOW As Integer = 2000      'Ritardo visualizzazione   
     Private Const DELAY_SEND As Integer = 30        'Ritardo invio messaggi
 
@@ -135,12 +131,11 @@ Partial Public Class frmTrasmetti
                             System.Threading.Thread.Sleep(9000)
                             If Terminale.Plc Then
                                 Dim Work As String
-                                ' A path with no backslash makes LastIndexOf return -1 and
-                                ' Substring throw, and the general handler reports it.
-                                Work = NomeFileApply.Substring(0, NomeFileApply.LastIndexOf("\"))
-                                NomeFilePages = Work & "\pages.s20"
+                                ' pages.s20 is taken from the folder of the application file.
+                                Work = System.IO.Path.GetDirectoryName(NomeFileApply)
+                                NomeFilePages = Work & "/pages.s20"
                             Else
-                                NomeFilePages = WorkDirectory & "\pages.s20"
+                                NomeFilePages = WorkDirectory & "/pages.s20"
                             End If
                             If FileEsiste(NomeFilePages) Then InviaProgrammaPlc()
                         End If
@@ -209,7 +204,7 @@ Partial Public Class frmTrasmetti
                 ' GOD is not SYS, so the procedure sends NomeFileApply; the name is swapped to
                 ' user.s20 in the same folder for that one call. EseguiProceduraTrasmissione
                 ' catches its own exceptions, so the restore below runs after it.
-                NomeFileApply = NomeFileApply.Substring(0, NomeFileApply.LastIndexOf("\")) & "\user.s20"
+                NomeFileApply = System.IO.Path.GetDirectoryName(NomeFileApply) & "/user.s20"
                 If FileEsiste(NomeFileApply) Then EseguiProceduraTrasmissione("GOD")
                 NomeFileApply = SaveNomeFileApply
             Else
@@ -232,6 +227,28 @@ Partial Public Class frmTrasmetti
 #End Region
 
 #Region "Funzioni Trasmissione"
+    ''' <summary>
+    ''' A new port on "COM" and PortaComPC + 1 at the given speed, no parity, 8 bits, one stop bit.
+    ''' Every wait lasts TimeOutTx (about one second) and every packet carries DimPack bytes.
+    ''' </summary>
+    Public Sub SettingPort(ByVal Baud As Integer)
+        ComRS232 = New System.IO.Ports.SerialPort("COM" & (My.Settings.PortaComPC + 1), Baud, System.IO.Ports.Parity.None, 8, System.IO.Ports.StopBits.One)
+        TimeOutTx = 1000
+        DimPack = LOAD_LEN
+        DatiCOM = ComRS232.PortName & " : " & ComRS232.BaudRate.ToString & " , " & ComRS232.Parity.ToString & " , " & ComRS232.DataBits.ToString & " , " & ComRS232.StopBits.ToString
+    End Sub
+
+    ''' <summary>
+    ''' Check of a framed command: the sum of the characters modulo 256 as two upper-case hex digits.
+    ''' </summary>
+    Public Function CalcolaCheck(ByVal Testo As String) As String
+        Dim Somma As Integer = 0
+        For Each C As Char In Testo
+            Somma += AscW(C)
+        Next
+        Return (Somma Mod 256).ToString("X2")
+    End Function
+
     Private Function Sincronizzazione() As Boolean
         LabelStato = ResourcesLang(307) '"Attesa di collegamento" ' "Sincronizzazione..."
         ComRS232.DtrEnable = False

@@ -3,8 +3,6 @@ Imports System.IO
 Partial Public Class frmTrasmetti
     Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
 
-   Const APPLI_START As Integer = &H10000
-
    Private Sub TimerTesti_Tick(sender As System.Object, e As System.EventArgs) Handles TimerTesti.Tick
       Try
          tssLabelStato.Text = LabelStato

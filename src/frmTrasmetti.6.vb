@@ -10,7 +10,6 @@ Partial Public Class frmTrasmetti
 
     'Programma
 
-    Private Const APPLI_START As Integer = 65536 'Inizio Applicativo 
 
 #End Region
 
@@ -259,8 +258,8 @@ LineOK:
             If My.Settings.AutoCheckPages AndAlso Terminale.Nome.ToUpper.Contains("KS_667") Then
                 FlgTx = 6
                 Dim path As String
-                path = NomeFileApply.Substring(0, NomeFileApply.LastIndexOf("\"))
-                NomeFilePages = path & "\pages.s20"
+                path = System.IO.Path.GetDirectoryName(NomeFileApply)
+                NomeFilePages = path & "/pages.s20"
                 If FileEsiste(NomeFilePages) Then CheckLoadedPages()
 
             End If

@@ -239,12 +239,10 @@ Partial Public Class frmTrasmetti
 
             If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
 
-            ' NomeFileApply must contain a backslash, otherwise Substring gets -1 and throws into
-            ' the general Catch. pages.s20 is always taken from the same folder as the application
-            ' file.
-            Dim NomeDir As String = NomeFileApply.Substring(0, NomeFileApply.LastIndexOf("\"))
+            ' pages.s20 is always taken from the same folder as the application file.
+            Dim NomeDir As String = System.IO.Path.GetDirectoryName(NomeFileApply)
 
-            NomeFilePages = NomeDir & "\pages.s20"
+            NomeFilePages = NomeDir & "/pages.s20"
 
             Dim Lett_S20 As New StreamReader(NomeFilePages, System.Text.Encoding.UTF8)
             Dim F_Pages As New List(Of String)

@@ -6,8 +6,6 @@ Imports ComponentFactory.Krypton.Toolkit
 Partial Public Class frmTrasmetti
     Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
 
-    Private Const BOOT_LEN As Integer = 11008
-
 #Region "Gestione Protocollo Fujitsu - Renesas"
 
     ''' <summary>
@@ -140,6 +138,26 @@ Partial Public Class frmTrasmetti
             FlgOK = False
             FlgClose = True
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills BootArray with the data fields of the RAM loader, the S-record file
+    ''' SysDlcDirectory &amp; Terminale.PathBoot, as hex text in file order.
+    ''' </summary>
+    Private Sub BootFileFujitsu()
+        Dim DimAddr As Integer
+        If BootArray Is Nothing Then BootArray = New List(Of String)
+        BootArray.Clear()
+        For Each Linea As String In File.ReadAllLines(SysDlcDirectory & Terminale.PathBoot)
+            Select Case Linea.Substring(0, 2)
+                Case "S1" : DimAddr = 4
+                Case "S2" : DimAddr = 6
+                Case "S3" : DimAddr = 8
+                Case Else : Continue For
+            End Select
+            ' Dopo tipo, lunghezza e indirizzo fino al check escluso
+            BootArray.Add(Linea.Substring(4 + DimAddr, Linea.Length - 6 - DimAddr))
+        Next
     End Sub
 
     Public Sub Reset_CPU()

@@ -1,0 +1,6 @@
+''' <summary>
+''' Wait window shown while frmPT100 talks to the terminal.
+''' </summary>
+Public Class frmWait
+
+End Class
