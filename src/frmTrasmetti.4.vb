@@ -455,7 +455,7 @@ Partial Public Class frmTrasmetti
         Try
             ComRS232.Encoding = System.Text.Encoding.Default()
             Do
-                S &= ComRS232.ReadExisting()
+                If ComRS232.BytesToRead > 0 Then S &= ComRS232.ReadExisting()
                 If FlgAnnulla Then Throw New System.ApplicationException(ResourcesLang(316)) 'Operazione annullata dall'utente
             Loop While Now.Ticks - TimeInizio < TimeOutAttesa * 10000 AndAlso Not S.Contains(CheckRisp)
         Catch ex As Exception
@@ -475,9 +475,9 @@ Partial Public Class frmTrasmetti
             ' into its value; ASCII would turn bytes above 7Fh into "?".
             ComRS232.Encoding = System.Text.Encoding.Default()
             Do
-                ' ReadExisting returns at once with whatever is buffered, so the port's
-                ' ReadTimeout never bounds this loop; only TimeOutAttesa does.
-                S &= ComRS232.ReadExisting()
+                ' Only what is buffered is read (Mono's ReadExisting waits ReadTimeout on an empty
+                ' buffer), so the port's ReadTimeout never bounds this loop; only TimeOutAttesa does.
+                If ComRS232.BytesToRead > 0 Then S &= ComRS232.ReadExisting()
                 For I As Integer = 0 To S.Length - 1
                     If Asc(S.Substring(I, 1)) = CheckRisp Then
                         ' Only the matching byte is returned and anything before it is dropped. On
