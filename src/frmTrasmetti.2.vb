@@ -123,6 +123,20 @@ Partial Public Class frmTrasmetti
         If ResourcesLang IsNot Nothing Then AggiornaStatusStripMain()
     End Sub
 
+    ''' <summary>
+    ''' The chosen terminal is stored and applied; AbilitazioniPulsanti loads it in PLC mode.
+    ''' </summary>
+    Private Sub cmbTerminali_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbTerminali.SelectedIndexChanged
+        My.Settings.NomeTerm = cmbTerminali.SelectedIndex
+        AbilitazioniPulsanti()
+        If VERSIONE_PROGRAMMA = PROGRAMMA.IXNENOR Then AggiornaNomeApply()
+    End Sub
+
+    Private Sub rbModeTERM_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles rbModeTERM.CheckedChanged
+        My.Settings.PLC_Term = rbModeTERM.Checked
+        AbilitazioniPulsanti()
+    End Sub
+
     Private Sub AggiornaNomeApply()
         ' This builds the same folder as SysDlcDirectory, so both depend on WorkDirectory being
         ' set first in Load.
@@ -134,6 +148,96 @@ Partial Public Class frmTrasmetti
         End If
         lblNomeFile.Text = NomeFileApply
         lblNomeFile.BackColor = Color.White
+    End Sub
+
+#End Region
+
+#Region "Comandi di Trasmissione"
+
+    ''' <summary>
+    ''' Common start of a transfer command: FlgTx as TimerTesti_Tick reads it, texts and buttons, then
+    ''' the file check (a missing file leaves its message to TimerTesti_Tick) and the worker on ThreadTx.
+    ''' </summary>
+    Private Sub AvviaTrasmissione(ByVal Tipo As Integer, ByVal FileOK As Func(Of Boolean), ByVal Lavoro As System.Threading.ThreadStart)
+        FlgTx = Tipo
+        AggiornaTestiTrasmissione()
+        AbiPulsantiTrasmissione(False)
+        If Not FileOK() Then Exit Sub
+        ThreadTx = New System.Threading.Thread(Lavoro)
+        ThreadTx.Start()
+    End Sub
+
+    Private Function TerminaleCAN() As Boolean
+        Return Terminale.CanOpen OrElse Terminale.Microprocessore.Contains("ARM")
+    End Function
+
+    ''' <summary>
+    ''' Pages and/or PLC program: in one CAN transfer, or through the version D procedure.
+    ''' </summary>
+    Private Sub InviaPaginePLC(ByVal Pagine As Boolean, ByVal PLC As Boolean)
+        FlgTxPages = Pagine
+        FlgTxPLC = PLC
+        If TerminaleCAN() Then
+            AvviaTrasmissione(2, AddressOf AggiornaApplicazione, AddressOf TxApplicationCAN)
+        Else
+            AvviaTrasmissione(If(PLC, 5, 2), AddressOf AggiornaApplicazione, AddressOf EseguiAggiornaApplicazioneVersioneD)
+        End If
+    End Sub
+
+    Private Sub tsbAggiornaBoot_Click(sender As System.Object, e As System.EventArgs) Handles tsbAggiornaBoot.Click, tsmAggiornaBoot.Click
+        AvviaTrasmissione(0, AddressOf AggiornaBoot, AddressOf EseguiAggiornaBoot)
+    End Sub
+
+    Private Sub tsbAggiornaSys_Click(sender As System.Object, e As System.EventArgs) Handles tsbAggiornaSys.Click, tsmAggiornaSistemaOperativo.Click
+        If Terminale.Microprocessore.Contains("FUJITSU") Then
+            AvviaTrasmissione(1, AddressOf AggiornaSistemaOperativo, AddressOf TxProgrammaFujitsu)
+        Else
+            AvviaTrasmissione(1, AddressOf AggiornaSistemaOperativo, Sub() EseguiProceduraTrasmissione("SYS"))
+        End If
+    End Sub
+
+    Private Sub tsbTxAppli_Click(sender As System.Object, e As System.EventArgs) Handles tsbTxAppli.Click, tsmInviaApplicazione.Click
+        If rbModeTERM.Checked Then
+            ' In modo terminale il terminale puo' non essere ancora caricato
+            If Terminale Is Nothing Then Terminale = New StrutturaTerminale
+            NomeFilePages = NomeFileApply
+            AvviaTrasmissione(3, AddressOf AggiornaApplicazione, AddressOf InviaProgrammaPlc)
+        ElseIf TerminaleCAN() Then
+            InviaPaginePLC(True, True)
+        ElseIf Terminale.Micro36109 Then
+            AvviaTrasmissione(2, AddressOf AggiornaApplicazione, AddressOf TxApplication36109)
+        ElseIf Terminale.Versione_D Then
+            InviaPaginePLC(True, True)
+        Else
+            AvviaTrasmissione(2, AddressOf AggiornaApplicazione, Sub() EseguiProceduraTrasmissione("GOD"))
+        End If
+    End Sub
+
+    Private Sub tsbTxPagine_Click(sender As System.Object, e As System.EventArgs) Handles tsbTxPagine.Click, tsmTrasmettiPagine.Click
+        InviaPaginePLC(True, False)
+    End Sub
+
+    Private Sub tsbTxPLC_Click(sender As System.Object, e As System.EventArgs) Handles tsbTxPLC.Click, tsmTrasmettiPLC.Click
+        InviaPaginePLC(False, True)
+    End Sub
+
+    Private Sub tsmTrasmettiFont_Click(sender As System.Object, e As System.EventArgs) Handles tsmTrasmettiFont.Click
+        ' Ne' pagine ne' PLC: solo la sezione Fonts del file
+        FlgTxPages = False
+        FlgTxPLC = False
+        AvviaTrasmissione(2, AddressOf AggiornaApplicazione, AddressOf TxApplicationCAN)
+    End Sub
+
+    Private Sub tsmControlloPagine_Click(sender As System.Object, e As System.EventArgs) Handles tsmControlloPagine.Click
+        AvviaTrasmissione(6, Function() True, AddressOf CheckLoadedPages)
+    End Sub
+
+    Private Sub tsmSetDefault_Click(sender As System.Object, e As System.EventArgs) Handles tsmSetDefault.Click
+        Try
+            SendMenu()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, ResourcesLang(112), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
 #End Region

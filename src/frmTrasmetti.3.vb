@@ -160,10 +160,9 @@ Partial Public Class frmTrasmetti
     End Sub
 
     ''' <summary>
-    ''' This only resets the counters and checks that the file exists; it sends nothing. As a Click
-    ''' handler, its Boolean result is ignored.
+    ''' This only resets the counters and checks that the file exists; it sends nothing.
     ''' </summary>
-    Public Function AggiornaBoot() As Boolean Handles tsmAggiornaBoot.Click, tsbAggiornaBoot.Click
+    Public Function AggiornaBoot() As Boolean
         ValByteTX = 0
         ValByteTotali = 0
         ' Plain string joining: no separator is added between SysDlcDirectory and PathBoot.

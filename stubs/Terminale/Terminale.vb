@@ -214,6 +214,7 @@ Module Terminale
     End Sub
 
     Private Sub ComandoIncorniciato(ByVal Cmd As String)
+        Console.WriteLine(Cmd)
         Select Case True
             Case Cmd = "menu", Cmd = "clf"
                 InviaTesto("ok")
