@@ -12,42 +12,9 @@ Partial Public Class frmTrasmetti
         ' discarded before the controls are filled.
         My.Settings.Reload()
 
-        ' Exactly one language item is checked only when LinguaPC is 0 to 3. Any other value
-        ' leaves all four unchecked.
-        tsmItaliano.Checked = My.Settings.LinguaPC = 0
-        tsmInglese.Checked = My.Settings.LinguaPC = 1
-        tsmPolacco.Checked = My.Settings.LinguaPC = 2
-        tsmTedesco.Checked = My.Settings.LinguaPC = 3
+        SpuntaLingua()
 
-        ' Theme numbers 0 and 2 to 7 pick their own palette. Case Else covers 1 and any unknown
-        ' stored value, falling back to Office2010Silver with index 1. The last argument always
-        ' equals the theme number that was applied.
-        Select Case My.Settings.Tema
-            Case 0
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Blue
-                UpdateCollapsedSizing(True, False, False, False, False, False, False, False, 0)
-            Case 2
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Black
-                UpdateCollapsedSizing(False, False, True, False, False, False, False, False, 2)
-            Case 3
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleOrange
-                UpdateCollapsedSizing(False, False, False, True, False, False, False, False, 3)
-            Case 4
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparklePurple
-                UpdateCollapsedSizing(False, False, False, False, True, False, False, False, 4)
-            Case 5
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleBlue
-                UpdateCollapsedSizing(False, False, False, False, False, True, False, False, 5)
-            Case 6
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalSystem
-                UpdateCollapsedSizing(False, False, False, False, False, False, True, False, 6)
-            Case 7
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalOffice2003
-                UpdateCollapsedSizing(False, False, False, False, False, False, False, True, 7)
-            Case Else
-                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Silver
-                UpdateCollapsedSizing(False, True, False, False, False, False, False, False, 1)
-        End Select
+        ImpostaTema(My.Settings.Tema)
 
         AggiornaLingua(True)
         CercaTerminali(False, cmbTerminali.Text)
@@ -89,6 +56,50 @@ Partial Public Class frmTrasmetti
                 lblNomeFile.BackColor = Color.White
         End Select
 
+    End Sub
+
+    Private Sub SpuntaLingua()
+        ' Exactly one language item is checked only when LinguaPC is 0 to 3. Any other value
+        ' leaves all four unchecked.
+        tsmItaliano.Checked = My.Settings.LinguaPC = 0
+        tsmInglese.Checked = My.Settings.LinguaPC = 1
+        tsmPolacco.Checked = My.Settings.LinguaPC = 2
+        tsmTedesco.Checked = My.Settings.LinguaPC = 3
+    End Sub
+
+    ''' <summary>
+    ''' Applies the palette of theme number Tema and checks its menu item.
+    ''' </summary>
+    Private Sub ImpostaTema(ByVal Tema As Integer)
+        ' Theme numbers 0 and 2 to 7 pick their own palette. Case Else covers 1 and any unknown
+        ' stored value, falling back to Office2010Silver with index 1. The last argument always
+        ' equals the theme number that was applied.
+        Select Case Tema
+            Case 0
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Blue
+                UpdateCollapsedSizing(True, False, False, False, False, False, False, False, 0)
+            Case 2
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Black
+                UpdateCollapsedSizing(False, False, True, False, False, False, False, False, 2)
+            Case 3
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleOrange
+                UpdateCollapsedSizing(False, False, False, True, False, False, False, False, 3)
+            Case 4
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparklePurple
+                UpdateCollapsedSizing(False, False, False, False, True, False, False, False, 4)
+            Case 5
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleBlue
+                UpdateCollapsedSizing(False, False, False, False, False, True, False, False, 5)
+            Case 6
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalSystem
+                UpdateCollapsedSizing(False, False, False, False, False, False, True, False, 6)
+            Case 7
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalOffice2003
+                UpdateCollapsedSizing(False, False, False, False, False, False, False, True, 7)
+            Case Else
+                DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Silver
+                UpdateCollapsedSizing(False, True, False, False, False, False, False, False, 1)
+        End Select
     End Sub
 
     ''' <summary>
@@ -148,6 +159,85 @@ Partial Public Class frmTrasmetti
         End If
         lblNomeFile.Text = NomeFileApply
         lblNomeFile.BackColor = Color.White
+    End Sub
+
+#End Region
+
+#Region "Comandi della Finestra"
+
+    Private Sub tsbApri_Click(sender As System.Object, e As System.EventArgs) Handles tsbApri.Click, tsmApri.Click
+        Using Dialogo As New OpenFileDialog
+            Dialogo.Filter = "S-Record (*.s20)|*.s20"
+            If My.Settings.DirectoryApri <> String.Empty Then Dialogo.InitialDirectory = System.IO.Path.GetDirectoryName(My.Settings.DirectoryApri)
+            If Dialogo.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            NomeFileApply = Dialogo.FileName
+        End Using
+        lblNomeFile.Text = NomeFileApply
+        lblNomeFile.BackColor = Color.White
+        My.Settings.DirectoryApri = NomeFileApply
+    End Sub
+
+    Private Sub tsbEsci_Click(sender As System.Object, e As System.EventArgs) Handles tsbEsci.Click, tsmEsci.Click
+        Me.Close()
+    End Sub
+
+    Private Sub chkGTS_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkGTS.CheckedChanged
+        My.Settings.GTS = chkGTS.Checked
+    End Sub
+
+    Private Sub tsmTema_Click(sender As System.Object, e As System.EventArgs) Handles tsmTemaOffice2010Blue.Click, tsmTemaOffice2010Silver.Click, _
+            tsmTemaOffice2010Black.Click, tsmTemaSparkleOrange.Click, tsmTemaSparklePurple.Click, tsmTemaSparkleBlue.Click, _
+            tsmTemaProfessionalSystem.Click, tsmTemaProfessionalOffice2003.Click
+        ' Numero del tema nell'ordine di ImpostaTema
+        ImpostaTema(Array.IndexOf({tsmTemaOffice2010Blue, tsmTemaOffice2010Silver, tsmTemaOffice2010Black, tsmTemaSparkleOrange, _
+                                   tsmTemaSparklePurple, tsmTemaSparkleBlue, tsmTemaProfessionalSystem, tsmTemaProfessionalOffice2003}, sender))
+    End Sub
+
+    Private Sub tsmLingua_Click(sender As System.Object, e As System.EventArgs) Handles tsmItaliano.Click, tsmInglese.Click, tsmPolacco.Click, tsmTedesco.Click
+        My.Settings.LinguaPC = CInt(CType(sender, ToolStripMenuItem).Tag)
+        SpuntaLingua()
+        AggiornaLingua(False)
+        AggiornaStatusStripMain()
+    End Sub
+
+    Private Sub tscPortaComPc_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles tscPortaComPc.SelectedIndexChanged
+        If tscPortaComPc.SelectedIndex < 0 Then Exit Sub
+        My.Settings.PortaComPC = tscPortaComPc.SelectedIndex
+        AggiornaStatusStripMain()
+    End Sub
+
+    Private Sub tscIcone_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles tscIcone.SelectedIndexChanged
+        ' AggiornaLingua svuota e riempie l'elenco
+        If tscIcone.SelectedIndex < 0 Then Exit Sub
+        My.Settings.Icone = tscIcone.SelectedIndex
+        AggiornaIcone(My.Settings.Icone)
+        AggiornaStatusStripMain()
+    End Sub
+
+    Private Sub tscBaudRateOnLine_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles tscBaudRateOnLine.SelectedIndexChanged
+        If tscBaudRateOnLine.SelectedIndex < 0 Then Exit Sub
+        My.Settings.BaudRateOnLine = tscBaudRateOnLine.SelectedIndex
+        AggiornaStatusStripMain()
+    End Sub
+
+    Private Sub tsmAutoControlloPagine_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles tsmAutoControlloPagine.CheckedChanged
+        My.Settings.AutoCheckPages = tsmAutoControlloPagine.Checked
+    End Sub
+
+    Private Sub tsmFastLoadPages_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles tsmFastLoadPages.CheckedChanged
+        My.Settings.FastLoadPages = tsmFastLoadPages.Checked
+    End Sub
+
+    Private Sub tsmInfo_Click(sender As System.Object, e As System.EventArgs) Handles tsmInfo.Click
+        frmInfo.ShowDialog(Me)
+    End Sub
+
+    Private Sub tsmHelp_Click(sender As System.Object, e As System.EventArgs) Handles tsmHelp.Click
+        Help.ShowHelp(Me, WorkDirectory & "/Help/LogicLoader.htm")
+    End Sub
+
+    Private Sub tsmPT100Default_Click(sender As System.Object, e As System.EventArgs) Handles tsmPT100Default.Click
+        frmPT100.ShowDialog(Me)
     End Sub
 
 #End Region

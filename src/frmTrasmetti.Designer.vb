@@ -619,7 +619,6 @@ Partial Class frmTrasmetti
         '
         'tsmHelp
         '
-        Me.tsmHelp.Enabled = False
         Me.tsmHelp.Name = "tsmHelp"
         Me.tsmHelp.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.F1), System.Windows.Forms.Keys)
         Me.tsmHelp.Size = New System.Drawing.Size(153, 22)

@@ -15,10 +15,13 @@ Public Class Banco
     Public Shared Frm As frmTrasmetti
     Public Shared Cartella As String
     Public Shared Risposta As DialogResult = DialogResult.OK
-    Public Shared ReadOnly Dialoghi As New List(Of String)        ' titoli dei messaggi risposti
+    Public Shared LasciaAperto As Boolean                          ' le finestre non di messaggio restano aperte
+    Public Shared ReadOnly Dialoghi As New List(Of String)        ' titoli delle finestre risposte
+    Public Shared ReadOnly Testi As New List(Of String)           ' testi delle finestre di messaggio
     Public Shared ReadOnly Uscita As New Text.StringBuilder        ' comandi visti dal terminale
     Public Shared Simulatore As Process
     Private ReadOnly Socat As Process
+    Private Shared ThreadUI As Control                            ' controllo del thread della finestra
 
     Public Sub New()
         Cartella = Application.StartupPath
@@ -48,17 +51,20 @@ Public Class Banco
         Simulatore.BeginOutputReadLine()
 
         Dim Pronto As New ManualResetEventSlim(False)
-        Dim ThreadUI As New Thread(Sub()
+        Dim Avvio As New Thread(Sub()
                                        Dim Risponditore As New Windows.Forms.Timer With {.Interval = 200}
                                        AddHandler Risponditore.Tick, AddressOf RispondiDialoghi
                                        Risponditore.Start()
+                                       ThreadUI = New Control
+                                       ThreadUI.CreateControl()
+                                       Dim Maniglia = ThreadUI.Handle
                                        Frm = Global.LogicLoader.My.MyProject.Forms.frmTrasmetti
                                        Frm.Show()
                                        Pronto.Set()
                                        Application.Run()
                                    End Sub)
-        ThreadUI.SetApartmentState(ApartmentState.STA)
-        ThreadUI.Start()
+        Avvio.SetApartmentState(ApartmentState.STA)
+        Avvio.Start()
         Pronto.Wait()
     End Sub
 
@@ -72,25 +78,42 @@ Public Class Banco
         Return Path.Combine({Cartella}.Concat(Parti).ToArray())
     End Function
 
+    ''' <summary>
+    ''' Answers the open message boxes with Risposta, and closes the other dialogs unless
+    ''' LasciaAperto; their titles and the message texts are kept.
+    ''' </summary>
     Private Shared Sub RispondiDialoghi(ByVal sender As Object, ByVal e As EventArgs)
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If F.GetType().Name.Contains("MessageBox") AndAlso F.Tag Is Nothing Then
-                F.Tag = "risposto"
-                SyncLock Dialoghi : Dialoghi.Add(F.Text) : End SyncLock
-                F.BeginInvoke(New Action(Sub() F.DialogResult = Risposta))
-            End If
+            Dim Messaggio = F.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If F.Tag IsNot Nothing OrElse Not F.Modal OrElse (Messaggio Is Nothing AndAlso LasciaAperto) Then Continue For
+            F.Tag = "risposto"
+            SyncLock Dialoghi
+                Dialoghi.Add(F.Text)
+                If Messaggio IsNot Nothing Then Testi.Add(CStr(Messaggio.GetValue(F)))
+            End SyncLock
+            F.BeginInvoke(New Action(Sub() F.DialogResult = If(Messaggio Is Nothing, DialogResult.OK, Risposta)))
         Next
+    End Sub
+
+    ''' <summary>
+    ''' A new frmTrasmetti, loaded as at a restart, after the old one has closed.
+    ''' </summary>
+    Public Shared Sub Riavvia()
+        UI(Sub()
+               Frm = Global.LogicLoader.My.MyProject.Forms.frmTrasmetti
+               Frm.Show()
+           End Sub)
     End Sub
 
     ''' <summary>
     ''' Runs an action on the form's UI thread.
     ''' </summary>
     Public Shared Sub UI(ByVal Azione As Action)
-        Frm.Invoke(Azione)
+        ThreadUI.Invoke(Azione)
     End Sub
 
     Public Shared Function UI(Of T)(ByVal Funzione As Func(Of T)) As T
-        Return CType(Frm.Invoke(Funzione), T)
+        Return CType(ThreadUI.Invoke(Funzione), T)
     End Function
 
     Public Shared Sub ScegliTerminale(ByVal Nome As String)
@@ -102,7 +125,10 @@ Public Class Banco
     ''' </summary>
     Public Shared Sub Esegui(ByVal Comando As Action)
         File.Delete(Percorso("memoria.s37"))
-        SyncLock Dialoghi : Dialoghi.Clear() : End SyncLock
+        SyncLock Dialoghi
+            Dialoghi.Clear()
+            Testi.Clear()
+        End SyncLock
         UI(Comando)
         Dim Limite As Date = Now.AddMinutes(2)
         Do
