@@ -71,6 +71,7 @@ Public Class ComandiFinestraTest
         Assert.True(Banco.UI(Function() Frm.IsDisposed))
 
         ' Come My.Application all'uscita
+        Impostazioni.DirectoryApri = Banco.Percorso("Prove", "app.s20")
         Impostazioni.Save()
         Banco.Riavvia()
         Assert.True(Banco.UI(Function() Banco.Frm.tsmTemaOffice2010Black.Checked))
