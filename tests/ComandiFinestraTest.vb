@@ -14,6 +14,7 @@ Public Class ComandiFinestraTest
 
     Public Sub New()
         Banco.UI(Sub() Frm.rbModePLC.Checked = True)
+        Banco.LasciaAperto = False
     End Sub
 
     ''' <summary>
@@ -43,15 +44,16 @@ Public Class ComandiFinestraTest
                      Dialogo.Controls.OfType(Of Button).First(Function(B) B.Text = Pulsante).PerformClick()
                  End Sub)
         ' Il comando continua dopo la chiusura del dialogo
-        Do While Banco.UI(Function() Application.OpenForms.Cast(Of Form).Contains(Dialogo))
+        For I As Integer = 1 To 50
+            If Not Banco.UI(Function() Application.OpenForms.Cast(Of Form).Contains(Dialogo)) Then Exit For
             Threading.Thread.Sleep(100)
-        Loop
+        Next
         Banco.LasciaAperto = False
     End Sub
 
     <Fact>
     Public Sub Apri_SceltaDelFileEAnnullamento()
-        Dim App = Banco.Percorso("Prove", "app.s20")
+        Dim App = Banco.Scrivi(Banco.Percorso("Prove", "app.s20"), Banco.Righe("1"c, 0, 16, 0))
         Dim Altro = Banco.Scrivi(Banco.Percorso("Prove", "altro.s20"), Banco.Righe("1"c, 0, 16, 0))
         ScegliFile(Altro, "Open")
         Assert.Equal(Altro, Banco.UI(Function() Frm.Controls.Find("lblNomeFile", True)(0).Text))

@@ -16,6 +16,7 @@ Public Class ComandiTrasmissioneTest
 
     Public Sub New()
         Banco.UI(Sub() Frm.rbModePLC.Checked = True)
+        Banco.LasciaAperto = False
         Banco.Risposta = DialogResult.OK
     End Sub
 
