@@ -193,6 +193,7 @@ Namespace ComponentFactory.Krypton.Toolkit
         Inherits Label
 
         Public Sub New()
+            AutoSize = True
             Values = New KryptonValues(Me, Function() Image, Sub(I) Image = I)
             StateCommon = New PaletteState(Me)
         End Sub
