@@ -93,9 +93,15 @@ Module Terminale
     End Sub
 
     Private Sub InviaTesto(ByVal Testo As String)
-        Dim Dati As Byte() = Encoding.ASCII.GetBytes(Testo)
-        Porta.Write(Dati, 0, Dati.Length)
+        Invia(Encoding.ASCII.GetBytes(Testo))
     End Sub
+
+    ''' <summary>
+    ''' The address in the first four bytes, high byte first.
+    ''' </summary>
+    Private Function Indirizzo32(ByVal Dati As IList(Of Byte)) As Integer
+        Return (CInt(Dati(0)) << 24) Or (CInt(Dati(1)) << 16) Or (CInt(Dati(2)) << 8) Or Dati(3)
+    End Function
 
     Private Function Check(ByVal Testo As String) As String
         Dim Somma As Integer = 0
@@ -149,8 +155,7 @@ Module Terminale
             StatoAttuale = Stato.Attesa
             ScriviMemoria()
         Else
-            Dim Indirizzo As Integer = (CInt(Pacchetto(0)) << 24) Or (CInt(Pacchetto(1)) << 16) Or (CInt(Pacchetto(2)) << 8) Or Pacchetto(3)
-            Scrivi(Indirizzo, Pacchetto.Skip(4).ToArray())
+            Scrivi(Indirizzo32(Pacchetto), Pacchetto.Skip(4).ToArray())
         End If
         Pacchetto.Clear()
         Invia(ACK)
@@ -187,7 +192,7 @@ Module Terminale
                 Dim Blocco As Byte() = LeggiByte(4 + 256)
                 If Blocco.Length = 260 Then
                     If Not Blocco.All(Function(X) X = &HFF) Then
-                        Scrivi((CInt(Blocco(0)) << 24) Or (CInt(Blocco(1)) << 16) Or (CInt(Blocco(2)) << 8) Or Blocco(3), Blocco.Skip(4).ToArray())
+                        Scrivi(Indirizzo32(Blocco), Blocco.Skip(4).ToArray())
                     End If
                     Invia(ACK)
                 End If
