@@ -18,6 +18,7 @@ Public Class Banco
     Public Shared LasciaAperto As Boolean                          ' le finestre non di messaggio restano aperte
     Public Shared ReadOnly Dialoghi As New List(Of String)        ' titoli delle finestre risposte
     Public Shared ReadOnly Testi As New List(Of String)           ' testi delle finestre di messaggio
+    Private Shared StatoRisposto As String                        ' stato mostrato quando si risponde a un messaggio
     Public Shared ReadOnly Uscita As New Text.StringBuilder        ' comandi visti dal terminale
     Public Shared Simulatore As Process
     Private ReadOnly Socat As Process
@@ -89,7 +90,10 @@ Public Class Banco
             F.Tag = "risposto"
             SyncLock Dialoghi
                 Dialoghi.Add(F.Text)
-                If Messaggio IsNot Nothing Then Testi.Add(CStr(Messaggio.GetValue(F)))
+                If Messaggio IsNot Nothing Then
+                    Testi.Add(CStr(Messaggio.GetValue(F)))
+                    StatoRisposto = Frm.tssLabelStato.Text
+                End If
             End SyncLock
             F.BeginInvoke(New Action(Sub() F.DialogResult = If(Messaggio Is Nothing, DialogResult.OK, Risposta)))
         Next
@@ -128,6 +132,7 @@ Public Class Banco
         SyncLock Dialoghi
             Dialoghi.Clear()
             Testi.Clear()
+            StatoRisposto = Nothing
         End SyncLock
         UI(Comando)
         Dim Limite As Date = Now.AddMinutes(2)
@@ -139,8 +144,13 @@ Public Class Banco
         Loop
     End Sub
 
+    ''' <summary>
+    ''' The status strip as it stood when the closing message was answered.
+    ''' </summary>
     Public Shared Function Stato() As String
-        Return UI(Function() Frm.tssLabelStato.Text)
+        SyncLock Dialoghi
+            Return StatoRisposto
+        End SyncLock
     End Function
 
     ''' <summary>

@@ -11,6 +11,7 @@ Public Class ComandiFinestraTest
 
     Private ReadOnly Frm As frmTrasmetti = Banco.Frm
     Private ReadOnly Impostazioni As Global.LogicLoader.My.MySettings = Global.LogicLoader.My.Settings
+    Private Shared Eseguito As Boolean                ' il comando cliccato da ApriDialogo e' tornato
 
     Public Sub New()
         Banco.UI(Sub() Frm.rbModePLC.Checked = True)
@@ -22,7 +23,11 @@ Public Class ComandiFinestraTest
     ''' </summary>
     Private Function ApriDialogo(ByVal Comando As ToolStripItem, ByVal Tipo As String) As Form
         Banco.LasciaAperto = True
-        Banco.UI(Sub() Frm.BeginInvoke(New Action(Sub() Comando.PerformClick())))
+        Eseguito = False
+        Banco.UI(Sub() Frm.BeginInvoke(New Action(Sub()
+                                                       Comando.PerformClick()
+                                                       Eseguito = True
+                                                   End Sub)))
         For I As Integer = 1 To 100
             Dim Dialogo = Banco.UI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.GetType().Name = Tipo))
             If Dialogo IsNot Nothing AndAlso Banco.UI(Function() Dialogo.Visible) Then
@@ -43,9 +48,9 @@ Public Class ComandiFinestraTest
                      End If
                      Dialogo.Controls.OfType(Of Button).First(Function(B) B.Text = Pulsante).PerformClick()
                  End Sub)
-        ' Il comando continua dopo la chiusura del dialogo
+        ' Il comando continua dopo la chiusura del dialogo: si attende che sia tornato
         For I As Integer = 1 To 50
-            If Not Banco.UI(Function() Application.OpenForms.Cast(Of Form).Contains(Dialogo)) Then Exit For
+            If Eseguito Then Exit For
             Threading.Thread.Sleep(100)
         Next
         Banco.LasciaAperto = False
