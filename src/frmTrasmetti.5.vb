@@ -341,11 +341,12 @@ Partial Public Class frmTrasmetti
          AddressTmp = Convert.ToInt32(Line.Substring(4, 6), 16)
       Else
          S1String = Line.Substring(8, (Lung - 3) * 2) ' - 3 tolto size cks 2 address 
-         AddressTmp = Convert.ToInt32(Line.Substring(4, 4), 16)
+         ' The 16-bit S1 address is an offset into the application area.
+         AddressTmp = Convert.ToInt32(Line.Substring(4, 4), 16) + APPLI_START
       End If
       i = 0
       For k As Integer = 0 To S1String.Length - 2 Step 2
-         ' The index is the address minus APPLI_START. A record below APPLI_START or past
+         ' The index is the address minus APPLI_START. An S2 record below APPLI_START or past
          ' APPLI_START + &H10000 throws ArgumentOutOfRangeException.
          ElencoByte.Item(AddressTmp + i - APPLI_START) = Convert.ToByte(S1String.Substring(k, 2), 16)
          i += 1

@@ -46,6 +46,9 @@ Public Class RegoleTrasmissioneTest
         Assert.Equal({&HFF, 5, 6, 7, &HFF}, Elenco.Skip(&HFF).Take(5).Select(Function(B) CInt(B)))
         ' La fine conta anche indirizzo e checksum: &H10100 + 7 - 1
         Assert.Equal(&H10106, Campo("pMaxAddr").GetValue(Frm))
+        ' L'indirizzo S1, di 16 bit, e' relativo all'inizio dell'applicazione
+        Frm.Store_Line(Banco.Record("1"c, &H200, {8, 9}), False)
+        Assert.Equal({8, 9}, Elenco.Skip(&H200).Take(2).Select(Function(B) CInt(B)))
     End Sub
 
     <Fact>
