@@ -140,8 +140,7 @@ Partial Public Class frmTrasmetti
          For ik = 1 To 11
             LabelStato = ResourcesLang(404) & " " & ik.ToString & " sec."
             If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
-            ' ik > 10 allows 10 attempts here, while the later loops test ik >= 10 and allow only
-            ' 9.
+            ' ik > 10 allows 10 attempts here and in the loops that follow.
             If ik > 10 Then
                srFileIn.Close()
                Transmission_Error(ResourcesLang(317))
@@ -153,7 +152,7 @@ Partial Public Class frmTrasmetti
          For ik = 1 To 11
             LabelStato = ResourcesLang(314) & " " & ik.ToString & " sec."
             If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
-            If ik >= 10 Then
+            If ik > 10 Then
                srFileIn.Close()
                Transmission_Error(ResourcesLang(407))
                Exit Sub
@@ -164,7 +163,7 @@ Partial Public Class frmTrasmetti
          For ik = 1 To 11
             LabelStato = ResourcesLang(404) & " " & ik.ToString & " sec."
             If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
-            If ik >= 10 Then
+            If ik > 10 Then
                srFileIn.Close()
                Transmission_Error(ResourcesLang(408))
                Exit Sub
@@ -178,7 +177,7 @@ Partial Public Class frmTrasmetti
          For ik = 1 To 11
             LabelStato = ResourcesLang(307) & ResourcesLang(314) & " " & ik.ToString & " sec."
             If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
-            If ik >= 10 Then
+            If ik > 10 Then
                srFileIn.Close()
                Transmission_Error(ResourcesLang(308))
                Exit Sub

@@ -89,11 +89,11 @@ Partial Public Class frmTrasmetti
                         ByteToRx = Ker_Command("MENU", False, Convert.ToChar(3))
                         If ByteToRx.Contains(Convert.ToChar(3)) Then Exit For
                     Next
-                    ' The >= 20 test allows only 19 attempts here, one fewer than the loop above.
+                    ' "menu" is tried up to 20 times as well.
                     For k = 1 To 21
                         LabelStato = ResourcesLang(314) & " " & k.ToString & " sec."
                         If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
-                        If k >= 20 Then
+                        If k > 20 Then
                             Transmission_Error(ResourcesLang(407) & "[Err.1]")
                             Exit Sub
                         End If

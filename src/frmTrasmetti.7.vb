@@ -281,14 +281,14 @@ Partial Public Class frmTrasmetti
 
             Next
 
-            ' Because the test is ix >= 20, "menu"/"ok" is tried only up to 19 times before Err.2.
+            ' "menu"/"ok" is tried up to 20 times as well, and the 21st pass reports Err.2.
             For ix = 1 To 21
 
                 LabelStato = ResourcesLang(314) & " " & ix.ToString & " sec."
 
                 If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
 
-                If ix >= 20 Then
+                If ix > 20 Then
                     Transmission_Error(ResourcesLang(407) & " [Err.2]")
                     Exit Sub
                 End If
