@@ -62,10 +62,10 @@ Partial Public Class frmTrasmetti
                 Thread.Sleep(500)
             Else
                 sTmp = String.Empty
-                Thread.Sleep(500)
-                ' Drop anything received before the wait, so only bytes arriving after it are
-                ' checked for the frame.
+                ' Drop anything received before the wait, so only bytes arriving from the wait on
+                ' are checked for the frame.
                 ComRS232.DiscardInBuffer()
+                Thread.Sleep(500)
                 ' If Opzioni(6) is off, wait up to about 50 seconds for an STX ACK ETX frame,
                 ' checking once per second. If it never arrives, the loop just ends and the
                 ' transfer goes on.
@@ -115,6 +115,7 @@ Partial Public Class frmTrasmetti
                 ' One unconfirmed line stops the whole transfer, and the lines already sent stay
                 ' sent.
                 If Not AttesaRisposta(10, 3, sTmp, True, 322) Then
+                    FilePages.Close()
                     Termina()
                     Messaggio = ResourcesLang(317)
                     Titolo = ResourcesLang(112)
