@@ -405,6 +405,7 @@ Public Class StrutturaTerminale
         Me.PipeHex = T.PipeHex
         Me.AD7730_Polar = T.AD7730_Polar
         Me.DisplayRemoto = T.DisplayRemoto
+        Me.EnaMotorePasso(0) = T.EnaMotorePasso(0)
         Me.EnaMotorePasso(1) = T.EnaMotorePasso(1)
         Me.LocalAlarmAddr = T.LocalAlarmAddr
         Me.StoricoAllarmi = T.StoricoAllarmi
