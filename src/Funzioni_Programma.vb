@@ -149,8 +149,10 @@ Module Funzioni_Programma
 
     Public Sub AggiornaIcone(ByVal DimIcone As Integer)
         Dim Txt As String
+        Dim Vecchie As New List(Of Image)
         Try
             With frmTrasmetti
+                ImmaginiMenu(.MenuStripMain.Items, Vecchie)
                 Txt = String.Empty
                 If DimIcone = 0 Then
                     ' 0 selects 32-pixel icons; any other value selects 16. The scaling size is
@@ -163,7 +165,8 @@ Module Funzioni_Programma
                 End If
 
                 ' Image.FromFile keeps each PNG open for the lifetime of the image. The first
-                ' missing file throws and stops the loop, which leaves a mix of new and old icons.
+                ' missing file throws and stops the loop, which leaves a mix of new and old icons
+                ' and releases none.
                 .tsmFile.Image = Image.FromFile(WorkDirectory + Txt + "/File.png")
                 .tsmApri.Image = Image.FromFile(WorkDirectory + Txt + "/Apri.png")
                 .tsmSetDefault.Image = Image.FromFile(WorkDirectory + Txt + "/SetDef.png")
@@ -206,11 +209,23 @@ Module Funzioni_Programma
 
                 .tsmControlloPagine.Image = Image.FromFile(WorkDirectory + Txt + "/BaudOnl.png")
 
+                ' The icons of the previous call are released once every new one is set.
+                Vecchie.ForEach(Sub(Vecchia) Vecchia.Dispose())
             End With
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, ResourcesLang(112), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds the images of Voci and of their submenus, at every level, to Immagini.
+    ''' </summary>
+    Private Sub ImmaginiMenu(ByVal Voci As ToolStripItemCollection, ByVal Immagini As List(Of Image))
+        For Each Voce As ToolStripItem In Voci
+            If Voce.Image IsNot Nothing Then Immagini.Add(Voce.Image)
+            If TypeOf Voce Is ToolStripMenuItem Then ImmaginiMenu(CType(Voce, ToolStripMenuItem).DropDownItems, Immagini)
+        Next
     End Sub
 
     Public Function SceltaIconaForm() As System.Drawing.Icon
