@@ -172,6 +172,8 @@ Public Class frmPT100
                         frmWait.Refresh()
 
                     Catch ex As Exception
+                        ' A step that fails stops the command, and the handler below reports it.
+                        Throw
                     End Try
                     Thread.Sleep(500)
                 Next
