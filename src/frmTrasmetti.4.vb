@@ -674,8 +674,8 @@ Partial Public Class frmTrasmetti
             End If
         Next
         ComRS232.Close()
-        ' Returns True whether or not any attempt was answered.
-        Return True
+        ' I is 4 after the loop only when no attempt was answered with ok.
+        Return I <= 3
     End Function
 
 #End Region
