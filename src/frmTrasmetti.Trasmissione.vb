@@ -697,4 +697,85 @@ Partial Public Class frmTrasmetti
         Refresh()
     End Sub
 
+    Private Sub TimerTesti_Tick(sender As System.Object, e As System.EventArgs) Handles TimerTesti.Tick
+        Try
+            tssLabelStato.Text = LabelStato
+            If FlgTx = 6 Then
+                Me.Text = ResourcesLang(150) & " - " & ResourcesLang(115)
+
+                lblFile.Text = ResourcesLang(117)
+                lblNomeFile.Text = NomeFilePages
+
+            Else
+                Me.Text = ResourcesLang(150)
+                lblFile.Text = ResourcesLang(299)
+                lblNomeFile.Text = NomeFileApply
+            End If
+            If DatiCOM <> String.Empty Then
+                tssLabelCOM.Text = DatiCOM
+            End If
+            lblValByteTotali.Text = ValByteTotali.ToString
+            lblValByteTotali.Refresh()
+            ' Maximum is set before Value, since a Value above Maximum throws
+            ' ArgumentOutOfRangeException.
+            pBar.Maximum = ValByteTotali
+            pBar.Value = ValByteTX
+            lblValByteTx.Text = ValByteTX.ToString
+            lblValByteTx.Refresh()
+            ' Floating division, e.g. 32640 of 65536 shows 49.8046875 %; a zero total shows 0 instead
+            ' of dividing.
+            lblPercentuale.Text = If(ValByteTotali = 0, "0", (100 * ValByteTX / ValByteTotali).ToString) & " %"
+            pBar.Refresh()
+            pBar.PerformStep()
+            StatusStrip.Refresh()
+            Select Case FlgTx
+                Case 0
+                    lblNomeFile.Text = ResourcesLang(311)
+                    lblNomeFile.BackColor = Color.SteelBlue
+                Case 1
+                    lblNomeFile.Text = ResourcesLang(418)
+                    lblNomeFile.BackColor = Color.LightBlue
+                Case 2, 5
+                    lblNomeFile.Text = NomeFileApply
+                    lblNomeFile.BackColor = Color.White
+                Case 3
+                    lblNomeFile.Text = NomeFilePages
+                    lblNomeFile.BackColor = Color.White
+            End Select
+            ' The timer is stopped before any MessageBox, because a modal box keeps pumping messages
+            ' and further ticks would show the box again.
+            If FlgClose Then
+                'disabilitare il timer
+                TimerTesti.Enabled = False
+                'compilazione campi testo
+                If Messaggio <> String.Empty Then
+                    If FlgTx = 6 Then
+                        tssLabelStato.Text = LabelStato
+                    Else
+                        tssLabelStato.Text = Messaggio
+                    End If
+
+                    ' The cancel text is shown as a warning, other results as information or error
+                    ' according to FlgOK.
+                    If Messaggio = ResourcesLang(316) Then
+                        MessageBox.Show(Messaggio, Titolo, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Else
+                        MessageBox.Show(Messaggio, Titolo, MessageBoxButtons.OK, If(FlgOK, MessageBoxIcon.Information, MessageBoxIcon.Error))
+                    End If
+                End If
+                ' Puts back the application file name kept in SaveNomeFileApply when FlgTx is 5.
+                If FlgTx = 5 Then
+                    NomeFileApply = SaveNomeFileApply
+                End If
+                AbiPulsantiTrasmissione(True)
+                DatiCOM = String.Empty
+            End If
+        Catch ex As Exception
+            If MessageBox.Show(ex.Message, ResourcesLang(112), MessageBoxButtons.OK, MessageBoxIcon.Error) = DialogResult.OK Then
+                Me.Close()
+                TimerTesti.Enabled = False
+            End If
+        End Try
+    End Sub
+
 End Class

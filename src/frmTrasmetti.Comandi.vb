@@ -332,4 +332,220 @@ Partial Public Class frmTrasmetti
 
 #End Region
 
+#Region "Abilitazione Pulsanti"
+    ''' <summary>
+    ''' This applies the mode, terminal and edition rules to every command. Later blocks override
+    ''' earlier ones, so the reduced-edition block must stay last.
+    ''' </summary>
+    Private Sub AbilitazioniPulsanti()
+
+        tsbTxAppli.Enabled = True
+        tsmInviaApplicazione.Enabled = True
+
+        tsbAggiornaBoot.Visible = rbVersCompleta.Checked
+        tsbAggiornaSys.Visible = rbVersCompleta.Checked
+        tsbTxPagine.Visible = rbVersCompleta.Checked
+        tsbTxPLC.Visible = rbVersCompleta.Checked
+
+        tsmAggiornaBoot.Visible = rbVersCompleta.Checked
+        tsmAggiornaSistemaOperativo.Visible = rbVersCompleta.Checked
+        tsmTrasmettiPagine.Visible = rbVersCompleta.Checked
+        tsmTrasmettiPLC.Visible = rbVersCompleta.Checked
+        tsmSetDefault.Visible = rbVersCompleta.Checked
+        tsmPT100Default.Visible = rbVersCompleta.Checked
+        tsmTrasmettiFont.Visible = rbVersCompleta.Checked
+        ToolStripSeparator1.Visible = rbVersCompleta.Checked
+        ToolStripSeparator2.Visible = rbVersCompleta.Checked
+        ToolStripSeparator3.Visible = rbVersCompleta.Checked
+        ToolStripSeparator5.Visible = rbVersCompleta.Checked
+
+
+        If rbModeTERM.Checked = True Then
+
+            chkGTS.Enabled = True
+
+            tsbAggiornaBoot.Enabled = False
+            tsbAggiornaSys.Enabled = False
+            tsbTxPagine.Enabled = False
+            tsbTxPLC.Enabled = False
+
+            tsmAggiornaBoot.Enabled = False
+            tsmAggiornaSistemaOperativo.Enabled = False
+            tsmTrasmettiPagine.Enabled = False
+            tsmTrasmettiPLC.Enabled = False
+            tsmBaudRateOnLine.Enabled = False
+
+            If ResourcesLang IsNot Nothing Then ToolTipHelp.SetToolTip(picInfo, ResourcesLang(1117))
+
+            cmbTerminali.Enabled = False
+
+            tsmSetDefault.Enabled = False
+            tsmPT100Default.Enabled = False
+            tsmTrasmettiFont.Enabled = False
+
+            tsmFastLoadPages.Enabled = False
+
+        Else
+
+            chkGTS.Enabled = False
+
+            chkGTS.Checked = False
+
+            ' In PLC mode Terminale must exist before CercaTerminali and the property reads below.
+            If Terminale Is Nothing Then
+                Terminale = New StrutturaTerminale
+            End If
+
+            CercaTerminali(True, cmbTerminali.Text)
+
+            ' The boot update is disabled only for CanOpen terminals whose Microprocessore lacks
+            ' "ARM".
+            If Terminale.CanOpen And Not Terminale.Microprocessore.Contains("ARM") Then
+                tsbAggiornaBoot.Enabled = False
+                tsmAggiornaBoot.Enabled = False
+            Else
+                tsbAggiornaBoot.Enabled = True
+                tsmAggiornaBoot.Enabled = True
+            End If
+
+            tsbAggiornaSys.Enabled = True
+
+            tsmAggiornaSistemaOperativo.Enabled = True
+
+            ' The comparison ignores case, so "yes" and "Yes" also enable the command.
+            tsbTxPagine.Enabled = If(Terminale.TxPagine.ToUpper = "YES", True, False)
+            tsmTrasmettiPagine.Enabled = If(Terminale.TxPagine.ToUpper = "YES", True, False)
+
+            tsbTxPLC.Enabled = If(Terminale.TxPlc.ToUpper = "YES", True, False)
+            tsmTrasmettiPLC.Enabled = If(Terminale.TxPlc.ToUpper = "YES", True, False)
+
+            ' Tooltip priority is Versione_D, then CanOpen or Micro36109, then Opzioni(1), then
+            ' the default text.
+            If ResourcesLang IsNot Nothing Then
+                If Terminale.Versione_D Then
+                    ToolTipHelp.SetToolTip(picInfo, ResourcesLang(1115))
+                ElseIf Terminale.CanOpen Or Terminale.Micro36109 Then
+                    ToolTipHelp.SetToolTip(picInfo, ResourcesLang(1116))
+                ElseIf Terminale.Opzioni(1) = True Then
+                    ToolTipHelp.SetToolTip(picInfo, ResourcesLang(1118))
+                Else
+                    ToolTipHelp.SetToolTip(picInfo, ResourcesLang(1117))
+                End If
+            End If
+
+            tsmBaudRateOnLine.Enabled = True
+            ' This selects baud index 3 for CanOpen terminals and index 1 otherwise.
+            tscBaudRateOnLine.SelectedIndex = If(Terminale.CanOpen, 3, 1)
+
+            cmbTerminali.Enabled = True
+
+            tsmSetDefault.Enabled = True
+            tsmPT100Default.Enabled = If(VERSIONE_PROGRAMMA <> 0, True, False)
+            ' Fonts are enabled only when NumColors equals APPLI_START (65536).
+            tsmTrasmettiFont.Enabled = If(NumColors = APPLI_START, True, False)
+
+            tsmFastLoadPages.Enabled = False
+
+
+        End If
+
+
+        ' Terminale may still be Nothing in TERM mode, hence the guard. Page checks are offered
+        ' only for KS_667 names in PLC mode.
+        Dim FlgKS667 As Boolean = (Terminale IsNot Nothing AndAlso Terminale.Nome.ToUpper.Contains("KS_667") AndAlso Not rbModeTERM.Checked)
+
+        tsmAutoControlloPagine.Enabled = FlgKS667
+        tsmAutoControlloPagine.Visible = FlgKS667
+
+        tsmControlloPagine.Enabled = FlgKS667
+        tsmControlloPagine.Visible = FlgKS667
+
+        ToolStripSeparator9.Visible = FlgKS667
+
+        ' Fast page loading ends disabled in every mode.
+        tsmFastLoadPages.Enabled = False
+
+        ' The reduced edition disables these even when the PLC branch enabled them.
+        If rbVersRidotta.Checked Then
+            tsbAggiornaBoot.Enabled = False
+            tsbAggiornaSys.Enabled = False
+            tsbTxPagine.Enabled = False
+            tsbTxPLC.Enabled = False
+
+            tsmAggiornaBoot.Enabled = False
+            tsmAggiornaSistemaOperativo.Enabled = False
+            tsmTrasmettiPagine.Enabled = False
+            tsmTrasmettiPLC.Enabled = False
+            tsmSetDefault.Enabled = False
+            tsmPT100Default.Enabled = False
+            tsmTrasmettiFont.Enabled = False
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' This locks every command during a transfer and leaves only btnAnnulla usable.
+    ''' </summary>
+    Private Sub AbiPulsantiTrasmissione(ByVal Flg_Ena As Boolean)
+
+        tsbEsci.Enabled = Flg_Ena
+        tsbApri.Enabled = Flg_Ena
+        tsbAggiornaBoot.Enabled = Flg_Ena
+        tsbAggiornaSys.Enabled = Flg_Ena
+        tsbTxAppli.Enabled = Flg_Ena
+        tsbTxPagine.Enabled = Flg_Ena
+        tsbTxPLC.Enabled = Flg_Ena
+
+        tsmEsci.Enabled = Flg_Ena
+        tsmApri.Enabled = Flg_Ena
+        tsmAggiornaBoot.Enabled = Flg_Ena
+        tsmAggiornaSistemaOperativo.Enabled = Flg_Ena
+        tsmTrasmettiPagine.Enabled = Flg_Ena
+        tsmTrasmettiPLC.Enabled = Flg_Ena
+        tsmInviaApplicazione.Enabled = Flg_Ena
+        cmbTerminali.Enabled = Flg_Ena
+        tsmOpzioni.Enabled = Flg_Ena
+        tsmQuestion.Enabled = Flg_Ena
+
+        btnAnnulla.Enabled = Not Flg_Ena
+        rbModeTERM.Enabled = Flg_Ena
+        rbModePLC.Enabled = Flg_Ena
+
+        tsmAutoControlloPagine.Enabled = Flg_Ena
+        tsmControlloPagine.Enabled = Flg_Ena
+
+        If Flg_Ena Then
+
+            ' A blanket enable would turn on commands the current mode forbids, so the rules are
+            ' reapplied before the transfer state is reset.
+            AbilitazioniPulsanti()
+
+            FlgTx = 2
+            FlgClose = False
+            FlgAnnulla = False
+
+            ValByteTX = 0
+            ValByteTotali = 0
+
+            LabelStato = String.Empty
+            TimerTesti.Enabled = True
+
+            Me.Text = ResourcesLang(150)
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' This saves the edition choice immediately.
+    ''' </summary>
+    Private Sub rbVersRidotta_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles rbVersRidotta.CheckedChanged
+        AbilitazioniPulsanti()
+
+        My.Settings.VersioneRidotta = rbVersRidotta.Checked
+        My.Settings.Save()
+    End Sub
+
+#End Region
+
 End Class
