@@ -141,7 +141,7 @@ Partial Public Class frmTrasmetti
                 If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
 
                 'S1/S2/S3
-                If FlgPageCan AndAlso NumColors = APPLI_START AndAlso StrLine(i).Length > 2 Then
+                If FlgPageCan AndAlso NumColors = 65536 AndAlso StrLine(i).Length > 2 Then
                     If StrLine(i).Substring(0, 2) = "S1" OrElse StrLine(i).Substring(0, 2) = "S2" OrElse StrLine(i).Substring(0, 2) = "S3" Then
                         Dim n As Integer = 16
                         Dim indA As String = If(FlgPageCan, "SA", "SB")
@@ -220,9 +220,9 @@ Partial Public Class frmTrasmetti
 
                 ' Data records were already sent as blocks above, so they skip Load_Line_Can.
                 If FlgPageCan Then
-                    If NumColors = APPLI_START AndAlso StrLine(i).Length > 2 AndAlso StrLine(i).Substring(0, 2) = "S1" Then GoTo LineOK
-                    If NumColors = APPLI_START AndAlso StrLine(i).Length > 2 AndAlso StrLine(i).Substring(0, 2) = "S2" Then GoTo LineOK
-                    If NumColors = APPLI_START AndAlso StrLine(i).Length > 2 AndAlso StrLine(i).Substring(0, 2) = "S3" Then GoTo LineOK
+                    If NumColors = 65536 AndAlso StrLine(i).Length > 2 AndAlso StrLine(i).Substring(0, 2) = "S1" Then GoTo LineOK
+                    If NumColors = 65536 AndAlso StrLine(i).Length > 2 AndAlso StrLine(i).Substring(0, 2) = "S2" Then GoTo LineOK
+                    If NumColors = 65536 AndAlso StrLine(i).Length > 2 AndAlso StrLine(i).Substring(0, 2) = "S3" Then GoTo LineOK
                     If Not Load_Line_Can(StrLine(i)) Then
                         Transmission_Error(ResourcesLang(413) & " [Err.3]")
                         Exit Sub
@@ -242,7 +242,7 @@ LineOK:
 
 
             ' The reply to RESET is not checked.
-            If NumColors = APPLI_START Then
+            If NumColors = 65536 Then
                 ByteToRx = Ker_Command("RESET", False, Convert.ToChar(6))
             End If
 
@@ -321,7 +321,7 @@ LineOK:
         LabelStato = ResourcesLang(315) : Thread.Sleep(500)
         LabelStato = ResourcesLang(409)
         ' The erase allows TMax - 1 attempts: 599 in block mode, otherwise 49.
-        Dim TMax As Integer = If(NumColors = APPLI_START, 600, ERASE_TIME)
+        Dim TMax As Integer = If(NumColors = 65536, 600, 50)
         For i = 1 To TMax
             LabelStato = ResourcesLang(410) & " " & i.ToString & " sec."
             ' Cancel returns True so the caller's own FlgAnnulla check raises the cancellation

@@ -441,8 +441,8 @@ Partial Public Class frmTrasmetti
 
             tsmSetDefault.Enabled = True
             tsmPT100Default.Enabled = If(VERSIONE_PROGRAMMA <> 0, True, False)
-            ' Fonts are enabled only when NumColors equals APPLI_START (65536).
-            tsmTrasmettiFont.Enabled = If(NumColors = APPLI_START, True, False)
+            ' Fonts are enabled only for a display of 65536 colours.
+            tsmTrasmettiFont.Enabled = If(NumColors = 65536, True, False)
 
             tsmFastLoadPages.Enabled = False
 

@@ -147,7 +147,7 @@ Partial Class frmTrasmetti
         Me.PanelVers.Location = New System.Drawing.Point(610, 12)
         Me.PanelVers.Name = "PanelVers"
         Me.PanelVers.Size = New System.Drawing.Size(226, 92)
-        Me.PanelVers.TabIndex = LOAD_LEN
+        Me.PanelVers.TabIndex = 128
         '
         'picBoxVers
         '
@@ -296,7 +296,7 @@ Partial Class frmTrasmetti
         Me.rbModePLC.Size = New System.Drawing.Size(103, 29)
         Me.rbModePLC.StateCommon.Image.ImageH = ComponentFactory.Krypton.Toolkit.PaletteRelativeAlign.Far
         Me.rbModePLC.StateCommon.Image.ImageV = ComponentFactory.Krypton.Toolkit.PaletteRelativeAlign.Center
-        Me.rbModePLC.TabIndex = STM_ACK
+        Me.rbModePLC.TabIndex = 121
         Me.rbModePLC.Tag = "0"
         Me.rbModePLC.Values.ExtraText = ":"
         Me.rbModePLC.Values.Text = "PLC"
@@ -569,7 +569,7 @@ Partial Class frmTrasmetti
         Me.tscPortaComPc.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.tscPortaComPc.Items.AddRange(New Object() {"COM 1", "COM 2", "COM 3", "COM 4", "COM 5", "COM 6", "COM 7", "COM 8", "COM 9", "COM 10", "COM 11", "COM 12", "COM 13", "COM 14"})
         Me.tscPortaComPc.Name = "tscPortaComPc"
-        Me.tscPortaComPc.Size = New System.Drawing.Size(STM_ACK, 23)
+        Me.tscPortaComPc.Size = New System.Drawing.Size(121, 23)
         '
         'tsmIcone
         '
@@ -584,7 +584,7 @@ Partial Class frmTrasmetti
         Me.tscIcone.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.tscIcone.Items.AddRange(New Object() {"Grandi", "Piccole"})
         Me.tscIcone.Name = "tscIcone"
-        Me.tscIcone.Size = New System.Drawing.Size(STM_ACK, 23)
+        Me.tscIcone.Size = New System.Drawing.Size(121, 23)
         '
         'tsmBaudRateOnLine
         '
@@ -599,7 +599,7 @@ Partial Class frmTrasmetti
         Me.tscBaudRateOnLine.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.tscBaudRateOnLine.Items.AddRange(New Object() {"9600", "19200", "38400", "115200"})
         Me.tscBaudRateOnLine.Name = "tscBaudRateOnLine"
-        Me.tscBaudRateOnLine.Size = New System.Drawing.Size(STM_ACK, 23)
+        Me.tscBaudRateOnLine.Size = New System.Drawing.Size(121, 23)
         '
         'tsmFastLoadPages
         '
@@ -742,7 +742,7 @@ Partial Class frmTrasmetti
         Me.lblNomeFile.BackColor = System.Drawing.SystemColors.ControlLightLight
         Me.lblNomeFile.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblNomeFile.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblNomeFile.Location = New System.Drawing.Point(444, DELAY_TIME)
+        Me.lblNomeFile.Location = New System.Drawing.Point(444, 110)
         Me.lblNomeFile.Name = "lblNomeFile"
         Me.lblNomeFile.Size = New System.Drawing.Size(401, 45)
         Me.lblNomeFile.TabIndex = 1
@@ -813,7 +813,7 @@ Partial Class frmTrasmetti
         Me.lblFile.ForeColor = System.Drawing.Color.Black
         Me.lblFile.Image = CType(resources.GetObject("lblFile.Image"), System.Drawing.Image)
         Me.lblFile.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        Me.lblFile.Location = New System.Drawing.Point(239, DELAY_TIME)
+        Me.lblFile.Location = New System.Drawing.Point(239, 110)
         Me.lblFile.Name = "lblFile"
         Me.lblFile.Size = New System.Drawing.Size(199, 45)
         Me.lblFile.TabIndex = 0
@@ -926,10 +926,10 @@ Partial Class frmTrasmetti
         '
         'ToolTipHelp
         '
-        Me.ToolTipHelp.AutomaticDelay = ERASE_TIME
+        Me.ToolTipHelp.AutomaticDelay = 50
         Me.ToolTipHelp.AutoPopDelay = 30000
         Me.ToolTipHelp.BackColor = System.Drawing.Color.Khaki
-        Me.ToolTipHelp.InitialDelay = ERASE_TIME
+        Me.ToolTipHelp.InitialDelay = 50
         Me.ToolTipHelp.ReshowDelay = 10
         Me.ToolTipHelp.ShowAlways = True
         Me.ToolTipHelp.ToolTipIcon = System.Windows.Forms.ToolTipIcon.Info

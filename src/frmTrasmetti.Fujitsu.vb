@@ -165,9 +165,7 @@ Partial Public Class frmTrasmetti
 
         ComRS232.Open()
         ComRS232.RtsEnable = True
-        ' ERASE_TIME here is an RTS pulse of 50 ms. Erase_Flash uses the same constant as its
-        ' attempt limit.
-        Thread.Sleep(ERASE_TIME)
+        Thread.Sleep(50)
         ComRS232.RtsEnable = False
 
         If Terminale.CanOpen Then
@@ -291,9 +289,9 @@ Partial Public Class frmTrasmetti
         For i As Integer = 1 To 51
             Try
                 If FlgAnnulla Then Return True
-                ' i reaches ERASE_TIME (50) before 51, so at most 49 waits of TimeOutTx each are
+                ' i reaches 50 before 51, so at most 49 waits of TimeOutTx each are
                 ' made before the erase counts as failed.
-                If i >= ERASE_TIME Then
+                If i >= 50 Then
                     ris = False
                     Exit For
                 End If

@@ -90,9 +90,7 @@ Partial Public Class frmTrasmetti
             ' The file is checked only now, after the device has already been started.
             If Not File.Exists(NomeFilePages) Then
                 Termina()
-                ' ResourcesLang(DELAY_TIME) picks a resource text by index; with DELAY_TIME at
-                ' 110, changing the delay constant also changes this message.
-                Messaggio = ResourcesLang(109) & NomeFilePages & ResourcesLang(DELAY_TIME)
+                Messaggio = ResourcesLang(109) & NomeFilePages & ResourcesLang(110)
                 Titolo = ResourcesLang(111)
                 FlgOK = False
                 FlgClose = True

@@ -176,9 +176,7 @@ Partial Public Class frmTrasmetti
 
     Private Function FileEsiste(ByVal NomeFile As String) As Boolean
         If Not File.Exists(NomeFile) Then
-            ' DELAY_TIME (110) doubles as the resource index of this text; changing the constant
-            ' changes the message.
-            Messaggio = ResourcesLang(109) & NomeFile & " " & ResourcesLang(DELAY_TIME) '" non presente"
+            Messaggio = ResourcesLang(109) & NomeFile & " " & ResourcesLang(110) '" non presente"
             Titolo = ResourcesLang(111)
             FlgOK = False
             FlgClose = True
