@@ -229,9 +229,9 @@ Module Funzioni_Programma
     End Sub
 
     Public Function SceltaIconaForm() As System.Drawing.Icon
-        ' Only value 1 selects LogicLoader_Ixnenor. Every other value uses the default icon.
+        ' Only the IXNENOR edition uses LogicLoader_Ixnenor. Every other edition uses the default icon.
         Select Case VERSIONE_PROGRAMMA
-            Case 1
+            Case PROGRAMMA.IXNENOR
                 Return My.Resources.LogicLoader_Ixnenor
             Case Else
                 Return My.Resources.LogicLoader

@@ -12,8 +12,8 @@ Public NotInheritable Class frmSplashScreen
 
         Application.EnableVisualStyles()
 
-        ' Only zero shows the Kernel logo. Any other value shows IXNENOR.
-        If VERSIONE_PROGRAMMA = 0 Then
+        ' The KERNEL edition shows its logo, the IXNENOR edition its own.
+        If VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL Then
             picLogoKernel.Visible = True
             picLogoIXNENOR.Visible = False
         Else

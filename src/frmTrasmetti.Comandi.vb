@@ -22,11 +22,10 @@ Partial Public Class frmTrasmetti
         ' selection.
         tscPortaComPc.SelectedIndex = My.Settings.PortaComPC
         tscIcone.SelectedIndex = My.Settings.Icone
-        ' When VERSIONE_PROGRAMMA is not 0, the saved PLC_Term value is ignored and PLC mode is
-        ' forced.
-        rbModeTERM.Checked = If(VERSIONE_PROGRAMMA = 0, My.Settings.PLC_Term, False)
+        ' In the IXNENOR edition the saved PLC_Term value is ignored and PLC mode is forced.
+        rbModeTERM.Checked = If(VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL, My.Settings.PLC_Term, False)
         ' This must follow the previous line because it reads the Checked state set there.
-        rbModePLC.Checked = If(VERSIONE_PROGRAMMA = 0, Not rbModeTERM.Checked, True)
+        rbModePLC.Checked = If(VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL, Not rbModeTERM.Checked, True)
         rbVersRidotta.Checked = My.Settings.VersioneRidotta
         ' This runs after rbVersRidotta is set, so exactly one of the pair ends up checked.
         rbVersCompleta.Checked = Not rbVersRidotta.Checked
@@ -39,16 +38,16 @@ Partial Public Class frmTrasmetti
         My.Forms.frmSplashScreen.Close()
         AggiornaStatusStripMain()
         FlgTx = 2
-        tsbApri.Enabled = VERSIONE_PROGRAMMA = 0
-        tsmApri.Enabled = VERSIONE_PROGRAMMA = 0
-        rbModeTERM.Enabled = VERSIONE_PROGRAMMA = 0
-        rbModeTERM.Visible = VERSIONE_PROGRAMMA = 0
-        chkGTS.Visible = VERSIONE_PROGRAMMA = 0
+        tsbApri.Enabled = VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL
+        tsmApri.Enabled = VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL
+        rbModeTERM.Enabled = VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL
+        rbModeTERM.Visible = VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL
+        chkGTS.Visible = VERSIONE_PROGRAMMA = PROGRAMMA.KERNEL
 
-        ' Version 1 derives the file from the terminal model. Every other version restores the
-        ' last opened path, even an empty one.
+        ' The IXNENOR edition derives the file from the terminal model. Every other edition
+        ' restores the last opened path, even an empty one.
         Select Case VERSIONE_PROGRAMMA
-            Case 1
+            Case PROGRAMMA.IXNENOR
                 AggiornaNomeApply()
             Case Else
                 NomeFileApply = My.Settings.DirectoryApri
@@ -440,7 +439,7 @@ Partial Public Class frmTrasmetti
             cmbTerminali.Enabled = True
 
             tsmSetDefault.Enabled = True
-            tsmPT100Default.Enabled = If(VERSIONE_PROGRAMMA <> 0, True, False)
+            tsmPT100Default.Enabled = If(VERSIONE_PROGRAMMA <> PROGRAMMA.KERNEL, True, False)
             ' Fonts are enabled only for a display of 65536 colours.
             tsmTrasmettiFont.Enabled = If(NumColors = 65536, True, False)
 
