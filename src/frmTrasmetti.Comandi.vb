@@ -76,28 +76,28 @@ Partial Public Class frmTrasmetti
         Select Case Tema
             Case 0
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Blue
-                UpdateCollapsedSizing(True, False, False, False, False, False, False, False, 0)
+                SpuntaTema(True, False, False, False, False, False, False, False, 0)
             Case 2
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Black
-                UpdateCollapsedSizing(False, False, True, False, False, False, False, False, 2)
+                SpuntaTema(False, False, True, False, False, False, False, False, 2)
             Case 3
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleOrange
-                UpdateCollapsedSizing(False, False, False, True, False, False, False, False, 3)
+                SpuntaTema(False, False, False, True, False, False, False, False, 3)
             Case 4
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparklePurple
-                UpdateCollapsedSizing(False, False, False, False, True, False, False, False, 4)
+                SpuntaTema(False, False, False, False, True, False, False, False, 4)
             Case 5
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.SparkleBlue
-                UpdateCollapsedSizing(False, False, False, False, False, True, False, False, 5)
+                SpuntaTema(False, False, False, False, False, True, False, False, 5)
             Case 6
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalSystem
-                UpdateCollapsedSizing(False, False, False, False, False, False, True, False, 6)
+                SpuntaTema(False, False, False, False, False, False, True, False, 6)
             Case 7
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.ProfessionalOffice2003
-                UpdateCollapsedSizing(False, False, False, False, False, False, False, True, 7)
+                SpuntaTema(False, False, False, False, False, False, False, True, 7)
             Case Else
                 DLC_Manager.GlobalPaletteMode = ComponentFactory.Krypton.Toolkit.PaletteModeManager.Office2010Silver
-                UpdateCollapsedSizing(False, True, False, False, False, False, False, False, 1)
+                SpuntaTema(False, True, False, False, False, False, False, False, 1)
         End Select
     End Sub
 
@@ -118,8 +118,8 @@ Partial Public Class frmTrasmetti
     ''' <summary>
     ''' Checks the menu item of the applied theme, stores its number and refreshes the status strip.
     ''' </summary>
-    Private Sub UpdateCollapsedSizing(ByVal Blue As Boolean, ByVal Silver As Boolean, ByVal Black As Boolean, ByVal Orange As Boolean, _
-                                      ByVal Purple As Boolean, ByVal SparkleBlue As Boolean, ByVal Sistema As Boolean, ByVal Office2003 As Boolean, ByVal Tema As Integer)
+    Private Sub SpuntaTema(ByVal Blue As Boolean, ByVal Silver As Boolean, ByVal Black As Boolean, ByVal Orange As Boolean, _
+                           ByVal Purple As Boolean, ByVal SparkleBlue As Boolean, ByVal Sistema As Boolean, ByVal Office2003 As Boolean, ByVal Tema As Integer)
         tsmTemaOffice2010Blue.Checked = Blue
         tsmTemaOffice2010Silver.Checked = Silver
         tsmTemaOffice2010Black.Checked = Black
