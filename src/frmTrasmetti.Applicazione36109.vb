@@ -233,7 +233,7 @@ Partial Public Class frmTrasmetti
       Dim i As Integer
       Dim AddressTmp As Integer
       Dim Lung As Integer
-      Dim S1String As String
+      Dim Dati As String
       'Account for the number lunghezza
       Lung = Convert.ToInt32(Line.Substring(2, 2), 16)
       If FlgS20 Then
@@ -255,18 +255,18 @@ Partial Public Class frmTrasmetti
       'Account for the address e the data
       If FlgS20 Then
          ' S2 has a 3-byte address and S1 a 2-byte one, so the data starts at character 10 or 8.
-         S1String = Line.Substring(10, (Lung - 4) * 2)  ' - 4(cksum+addr2byte) tolto size cks 2 address.
+         Dati = Line.Substring(10, (Lung - 4) * 2)  ' - 4(cksum+addr2byte) tolto size cks 2 address.
          AddressTmp = Convert.ToInt32(Line.Substring(4, 6), 16)
       Else
-         S1String = Line.Substring(8, (Lung - 3) * 2) ' - 3 tolto size cks 2 address 
+         Dati = Line.Substring(8, (Lung - 3) * 2) ' - 3 tolto size cks 2 address 
          ' The 16-bit S1 address is an offset into the application area.
          AddressTmp = Convert.ToInt32(Line.Substring(4, 4), 16) + APPLI_START
       End If
       i = 0
-      For k As Integer = 0 To S1String.Length - 2 Step 2
+      For k As Integer = 0 To Dati.Length - 2 Step 2
          ' The index is the address minus APPLI_START. An S2 record below APPLI_START or past
          ' APPLI_START + &H10000 throws ArgumentOutOfRangeException.
-         ElencoByte.Item(AddressTmp + i - APPLI_START) = Convert.ToByte(S1String.Substring(k, 2), 16)
+         ElencoByte.Item(AddressTmp + i - APPLI_START) = Convert.ToByte(Dati.Substring(k, 2), 16)
          i += 1
       Next
    End Sub
@@ -274,7 +274,7 @@ Partial Public Class frmTrasmetti
    ''Scrittura line to PDK3808
    Public Function Load_Line(ByVal Address As Integer, ByVal Load_Len As Integer, ByVal Flg36109 As Boolean) As Boolean
       Dim ik As Integer
-      Dim Bias As Integer
+      Dim Indice As Integer
       Dim ia As Integer
       Dim sAddress4bytes(3) As Byte
       Dim sBuf As Byte
@@ -312,8 +312,8 @@ Partial Public Class frmTrasmetti
             Else
                ' With Flg36109 the list index is relative to APPLI_START; without it the address
                ' is used directly as the index.
-               Bias = If(Flg36109, CInt(Address + ic - APPLI_START - 4), CInt(Address + ic - 4))
-               BufRS232(ic) = ElencoByte.Item(Bias)
+               Indice = If(Flg36109, CInt(Address + ic - APPLI_START - 4), CInt(Address + ic - 4))
+               BufRS232(ic) = ElencoByte.Item(Indice)
             End If
          Next
          ComRS232.Write(BufRS232, 0, DimPack + 4)

@@ -177,24 +177,24 @@ Partial Public Class frmTrasmetti
 
                     Dim FlgUguali As Boolean = False
 
-                    Dim S1 As String = String.Empty
-                    Dim S2 As String = String.Empty
+                    Dim DatiLetti As String = String.Empty
+                    Dim DatiFile As String = String.Empty
 
-                    ' A reply shorter than NumByteAppl*4+4 leaves S1 and S2 empty and counts as a
-                    ' mismatch. The reply data is read from index 1, and the file data starts
-                    ' right after type, count and address (SizePage*2+2, which is 8 for S1).
+                    ' A reply shorter than NumByteAppl*4+4 leaves DatiLetti and DatiFile empty and
+                    ' counts as a mismatch. The reply data is read from index 1, and the file data
+                    ' starts right after type, count and address (SizePage*2+2, which is 8 for S1).
                     If Risposta.Length >= (NumByteAppl * 4 + 4) Then
-                        S1 = Risposta.Substring(1, NumByteAppl * 4)
-                        S2 = F_Pages.Item(cntAddr).Substring(SizePage * 2 + 2, NumByteAppl * 4)
-                        If S1 = S2 Then FlgUguali = True
+                        DatiLetti = Risposta.Substring(1, NumByteAppl * 4)
+                        DatiFile = F_Pages.Item(cntAddr).Substring(SizePage * 2 + 2, NumByteAppl * 4)
+                        If DatiLetti = DatiFile Then FlgUguali = True
                     End If
 
                     If Not FlgUguali Then
 
                         Dim lErr As String = ResourcesLang(112) & " : " & ResourcesLang(63) & " = " & cntAddr.ToString & vbCrLf & _
                                              "Len = " & Risposta.Length & " ; " & NumByteAppl & vbCrLf & _
-                                             "Read = " & S1 & vbCrLf & _
-                                             "File S20 = " & S2
+                                             "Read = " & DatiLetti & vbCrLf & _
+                                             "File S20 = " & DatiFile
 
                         Ker_Command("RESET", False, Convert.ToChar(6)).Contains(Convert.ToChar(6))
 

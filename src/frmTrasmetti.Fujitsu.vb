@@ -316,20 +316,20 @@ Partial Public Class frmTrasmetti
     End Function
 
     Public Function LoadFileS20Fuji() As Boolean
-        Dim ms As New StreamReader(NomeFileSys, Encoding.UTF8)
+        Dim FileSys As New StreamReader(NomeFileSys, Encoding.UTF8)
         Dim lines As New List(Of String)
         Dim risposta As String
         lines.Clear()
 
         pMinAddr = 0
         pMaxAddr = 0
-        Do Until ms.EndOfStream
+        Do Until FileSys.EndOfStream
             ' pMaxAddr and ValByteTotali count lines, not bytes, so progress here advances by
             ' record.
             pMaxAddr += 1
-            lines.Add(ms.ReadLine())
+            lines.Add(FileSys.ReadLine())
         Loop
-        ms.Close()
+        FileSys.Close()
 
         ValByteTotali = pMaxAddr
         ValByteTX = 0

@@ -536,15 +536,15 @@ Partial Public Class frmTrasmetti
 
     Private Function CreaListaFromFile(ByVal NomeFileTx As String) As List(Of Byte)
         Dim ListaDep As New List(Of Byte)
-        Dim FileStream As StreamReader = Nothing
+        Dim FileS20 As StreamReader = Nothing
         'Ricerca di Riga 
         Try
             pMinAddr = Integer.MaxValue
             pMaxAddr = 0
             ListaDep.Clear()
-            FileStream = New StreamReader(NomeFileTx, System.Text.Encoding.UTF8)
-            While Not FileStream.EndOfStream
-                FileLine = FileStream.ReadLine
+            FileS20 = New StreamReader(NomeFileTx, System.Text.Encoding.UTF8)
+            While Not FileS20.EndOfStream
+                FileLine = FileS20.ReadLine
                 If FileLine.Substring(0, 2) = "S1" Then DimAddr = 4
                 If FileLine.Substring(0, 2) = "S2" Then DimAddr = 6
                 If FileLine.Substring(0, 2) = "S1" Or FileLine.Substring(0, 2) = "S2" Then
@@ -570,11 +570,11 @@ Partial Public Class frmTrasmetti
             For I As Integer = 0 To pMaxAddr - 1
                 ListaDep.Add(&HFF)
             Next I
-            FileStream.Close()
+            FileS20.Close()
 
-            FileStream = New StreamReader(NomeFileTx, System.Text.Encoding.UTF8)
-            While Not FileStream.EndOfStream
-                FileLine = FileStream.ReadLine
+            FileS20 = New StreamReader(NomeFileTx, System.Text.Encoding.UTF8)
+            While Not FileS20.EndOfStream
+                FileLine = FileS20.ReadLine
                 If FileLine.Substring(0, 2) = "S1" Then DimAddr = 4
                 If FileLine.Substring(0, 2) = "S2" Then DimAddr = 6
                 If FileLine.Substring(0, 2) = "S1" Or FileLine.Substring(0, 2) = "S2" Then
@@ -589,10 +589,10 @@ Partial Public Class frmTrasmetti
                     Next
                 End If
             End While
-            If FileStream IsNot Nothing Then FileStream.Close()
+            If FileS20 IsNot Nothing Then FileS20.Close()
         Catch ex As Exception
             Termina()
-            If FileStream IsNot Nothing Then FileStream.Close()
+            If FileS20 IsNot Nothing Then FileS20.Close()
             Messaggio = ex.Message
             Titolo = ResourcesLang(112) 'Errore del Sistema
             FlgOK = False
