@@ -292,7 +292,7 @@ Module Funzioni_Programma
                                     ' Substring(4) skips the '=' after "PLC", so "PLC=YES" tests
                                     ' "YES". Every terminal is recorded with its flag, but the
                                     ' combo lists only PLC terminals plus T_322.
-                                    frmTrasmetti.TerminalePLC.Add(Terminale, (If(Stringa.Substring(4).ToUpper = "YES", 1, 0) = 1))
+                                    frmTrasmetti.TerminalePLC.Add(Terminale, Stringa.Substring(4).ToUpper = "YES")
                                     If (Stringa.Substring(4).ToUpper = "YES") Or (Terminale = "T_322") Then
                                         frmTrasmetti.cmbTerminali.Items.Add(Terminale)
                                     End If
@@ -340,7 +340,7 @@ Module Funzioni_Programma
                                             Case "PATHSYS"
                                                 .PathSys = Stringa.Substring(Posizione + 1).ToUpper
                                             Case "FLGINVPAGPLC"
-                                                .FlgInvPagPlc = If(Stringa.Substring(Posizione + 1).ToUpper = "YES", 1, 0) = 1
+                                                .FlgInvPagPlc = Stringa.Substring(Posizione + 1).ToUpper = "YES"
                                             Case "AUTOUPDATE"
                                                 .AutoUpdate = Stringa.Substring(Posizione + 1).ToUpper
                                             Case "MICROPROCESSORE"
@@ -348,7 +348,7 @@ Module Funzioni_Programma
                                             Case "DISPLAY"
                                                 .Display = Stringa.Substring(Posizione + 1).ToUpper
                                             Case "PLC"
-                                                .Plc = If(Stringa.Substring(Posizione + 1).ToUpper = "YES", 1, 0) = 1
+                                                .Plc = Stringa.Substring(Posizione + 1).ToUpper = "YES"
                                                 ' SavePLC keeps its own copy of the flag, so later
                                                 ' changes to Terminale.Plc do not reach it.
                                                 SavePLC = .Plc
@@ -543,7 +543,7 @@ Module Funzioni_Programma
 
                                             Case "CAN_OPEN"
                                                 Dim I As Integer
-                                                .CanOpen = (If(Stringa.Substring(Posizione + 1).ToUpper = "YES", 1, 0) = 1)
+                                                .CanOpen = Stringa.Substring(Posizione + 1).ToUpper = "YES"
                                                 ' SaveCAN keeps its own copy, just as SavePLC does
                                                 ' for PLC.
                                                 SaveCAN = .CanOpen
@@ -561,17 +561,17 @@ Module Funzioni_Programma
                                                     Loop While I <= 1023
                                                 End If
                                             Case "LADDER_INTERPRETATO"
-                                                .LadderInterpretato = If(Stringa.Substring(Posizione + 1).ToUpper = "YES", 1, 0) = 1
+                                                .LadderInterpretato = Stringa.Substring(Posizione + 1).ToUpper = "YES"
                                             Case "VERSIONE_D"
-                                                .Versione_D = If(Stringa.Substring(Posizione + 1).ToUpper = "YES", 1, 0) = 1
+                                                .Versione_D = Stringa.Substring(Posizione + 1).ToUpper = "YES"
                                             Case "MICRO36109"
-                                                .Micro36109 = If(Stringa.Substring(Posizione + 1).ToUpper = "YES", 1, 0) = 1
+                                                .Micro36109 = Stringa.Substring(Posizione + 1).ToUpper = "YES"
                                             Case "DISPLAYCOLORI"
                                                 Dim I As Integer
                                                 I = Stringa.IndexOf(",", Posizione + 1)
                                                 ' Example: "DISPLAYCOLORI=YES,256" gives
                                                 ' DisplayColori True and NumColors "256".
-                                                .DisplayColori = If(Stringa.Substring(Posizione + 1, I - Posizione - 1).ToUpper = "YES", 1, 0) = 1
+                                                .DisplayColori = Stringa.Substring(Posizione + 1, I - Posizione - 1).ToUpper = "YES"
                                                 NumColors = Stringa.Substring(I + 1)
                                             Case "CHKVIEW"
                                                 .SettingsView = Stringa.Substring(Posizione + 1).ToUpper

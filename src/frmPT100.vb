@@ -109,35 +109,35 @@ Public Class frmPT100
                         Select Case J
                             Case 0
                                 CommandStr = "00D00000003" & _
-                                 Convert.ToChar(CByte(4))
+                                 Convert.ToChar(4)
 
                             Case 1
 
                                 Select Case Cmd
                                     Case 1
                                         CommandStr = "00D00000004" & _
-                                        Convert.ToChar(CByte(4))
+                                        Convert.ToChar(4)
 
                                     Case 2
                                         CommandStr = "00D00000005" & _
-                                        Convert.ToChar(CByte(4))
+                                        Convert.ToChar(4)
 
                                     Case Else
                                         CommandStr = "00D00000006" & _
-                                         Convert.ToChar(CByte(4))
+                                         Convert.ToChar(4)
 
                                 End Select
 
                             Case Else
                                 CommandStr = "00D00000000" & _
-                                Convert.ToChar(CByte(4))
+                                Convert.ToChar(4)
 
                         End Select
 
                         Cks = frmTrasmetti.CalcolaCheck(CommandStr)
                         ' Frame is STX, then the command ending in EOT, then checksum, then ETX.
-                        DatoDigit = Convert.ToChar(CByte(2)) & CommandStr & _
-                            Cks & Convert.ToChar(CByte(3))
+                        DatoDigit = Convert.ToChar(2) & CommandStr & _
+                            Cks & Convert.ToChar(3)
 
                         ' Stale bytes would otherwise be read as the reply to this frame.
                         ComRS232.DiscardInBuffer()
@@ -146,9 +146,9 @@ Public Class frmPT100
                         ComRS232.Write(DatoDigit)
                         Dim Ricevuto As String
                         Ricevuto = String.Empty
-                        Ricevuto = frmTrasmetti.AttesaRS232Stringa(Convert.ToChar(CByte(3)), False, 2000)
+                        Ricevuto = frmTrasmetti.AttesaRS232Stringa(Convert.ToChar(3), False, 2000)
                         ' An ACK byte anywhere in the reply counts as acknowledgement.
-                        If Ricevuto.Contains(Convert.ToChar(CByte(6))) Then
+                        If Ricevuto.Contains(Convert.ToChar(6)) Then
                             frmWait.lblInfo.Text = "DATA.00 - Step " & (J + 1).ToString & " - OK "
                             ErroreInvio += 1
                             ' The retry count is per step, so it restarts after each acknowledged

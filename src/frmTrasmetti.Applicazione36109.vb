@@ -290,7 +290,7 @@ Partial Public Class frmTrasmetti
       sTmp = Convert.ToString(Address, 16)
       sTmp = sTmp.PadLeft(8, "0"c)
       For ik = 0 To 7 Step 2
-         sAddress4bytes(Convert.ToInt32(ik / 2)) = Convert.ToByte(sTmp.Substring(ik, 2), 16)
+         sAddress4bytes(ik \ 2) = Convert.ToByte(sTmp.Substring(ik, 2), 16)
       Next
 
       For ia = 0 To Load_Len - 1
@@ -312,7 +312,7 @@ Partial Public Class frmTrasmetti
             Else
                ' With Flg36109 the list index is relative to APPLI_START; without it the address
                ' is used directly as the index.
-               Indice = If(Flg36109, CInt(Address + ic - APPLI_START - 4), CInt(Address + ic - 4))
+               Indice = If(Flg36109, Address + ic - APPLI_START - 4, Address + ic - 4)
                BufRS232(ic) = ElencoByte.Item(Indice)
             End If
          Next

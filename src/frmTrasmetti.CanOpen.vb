@@ -302,7 +302,7 @@ LineOK:
                 ' Reading starts at character 6, past the two-letter prefix and the count field.
                 ' The trailing "CC" is never sent. A non-empty line needs at least 526 characters
                 ' or Substring throws.
-                ByteToTx(i + 4) = CByte(Convert.ToInt32(LineToSend.Substring(i * 2 + 6, 2), 16))
+                ByteToTx(i + 4) = Convert.ToByte(LineToSend.Substring(i * 2 + 6, 2), 16)
             End If
 
         Next

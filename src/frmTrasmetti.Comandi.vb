@@ -412,11 +412,11 @@ Partial Public Class frmTrasmetti
             tsmAggiornaSistemaOperativo.Enabled = True
 
             ' The comparison ignores case, so "yes" and "Yes" also enable the command.
-            tsbTxPagine.Enabled = If(Terminale.TxPagine.ToUpper = "YES", True, False)
-            tsmTrasmettiPagine.Enabled = If(Terminale.TxPagine.ToUpper = "YES", True, False)
+            tsbTxPagine.Enabled = Terminale.TxPagine.ToUpper = "YES"
+            tsmTrasmettiPagine.Enabled = Terminale.TxPagine.ToUpper = "YES"
 
-            tsbTxPLC.Enabled = If(Terminale.TxPlc.ToUpper = "YES", True, False)
-            tsmTrasmettiPLC.Enabled = If(Terminale.TxPlc.ToUpper = "YES", True, False)
+            tsbTxPLC.Enabled = Terminale.TxPlc.ToUpper = "YES"
+            tsmTrasmettiPLC.Enabled = Terminale.TxPlc.ToUpper = "YES"
 
             ' Tooltip priority is Versione_D, then CanOpen or Micro36109, then Opzioni(1), then
             ' the default text.
@@ -439,9 +439,9 @@ Partial Public Class frmTrasmetti
             cmbTerminali.Enabled = True
 
             tsmSetDefault.Enabled = True
-            tsmPT100Default.Enabled = If(VERSIONE_PROGRAMMA <> PROGRAMMA.KERNEL, True, False)
+            tsmPT100Default.Enabled = VERSIONE_PROGRAMMA <> PROGRAMMA.KERNEL
             ' Fonts are enabled only for a display of 65536 colours.
-            tsmTrasmettiFont.Enabled = If(NumColors = 65536, True, False)
+            tsmTrasmettiFont.Enabled = NumColors = 65536
 
             tsmFastLoadPages.Enabled = False
 

@@ -32,7 +32,7 @@ Partial Public Class frmTrasmetti
             sTmp = "00" & Comando.ToString
             ' The frame is STX, "00" plus the command, CalcolaCheck of that text, then ETX; the
             ' check covers neither STX nor ETX.
-            sTmp = CStr(Convert.ToChar(&H2)) & sTmp & CalcolaCheck(sTmp) & CStr(Convert.ToChar(&H3))
+            sTmp = Convert.ToChar(&H2) & sTmp & CalcolaCheck(sTmp) & Convert.ToChar(&H3)
             ComRS232.Write(sTmp)
             ' Up to 10 attempts of TimeOutTx ms each for ACK (06h), resending the frame from the
             ' second attempt.
@@ -50,7 +50,7 @@ Partial Public Class frmTrasmetti
             'Invio dello Start-Download  CheckTrasm --> "ACK"
             LabelStato = "PLC OK !"
             LabelStato = ResourcesLang(318) 'Trasmissione procedura di start
-            sTmp = CStr(Convert.ToChar(&H2))
+            sTmp = Convert.ToChar(&H2)
             ComRS232.DiscardInBuffer()
             ComRS232.Write(sTmp)
             ' The bare STX must be answered with 16h; it is also the frame resent while waiting
@@ -267,7 +267,7 @@ Partial Public Class frmTrasmetti
                 ' Cancellation returns True; the caller must test FlgAnnulla.
                 If FlgAnnulla Then Return True 'Test di annullo progressivo
                 ComRS232.DiscardInBuffer()
-                ComRS232.Write(CStr(Convert.ToChar(0)))                         'Invio della sequenza 00h per sicronizzazione
+                ComRS232.Write(Convert.ToChar(0))                         'Invio della sequenza 00h per sicronizzazione
                 Dim sRisp As String = AttesaRS232Integer(0, True, TimeOutTx)      'Attesa di sequenza "00"
                 If sRisp.Length > 0 Then 'Ricezione di 00h?
                     If Asc(sRisp.Substring(0, 1)) = 0 Then
@@ -289,7 +289,7 @@ Partial Public Class frmTrasmetti
         LabelStato = ResourcesLang(309)  '"Verifica stato del PLC" 'Verifica dello stato del PLC
         ComRS232.ReadTimeout = 5000
         If ComRS232.IsOpen Then
-            ComRS232.Write(CStr(Convert.ToChar(&H55))) 'Attesa di attivazione Bootloader
+            ComRS232.Write(Convert.ToChar(&H55)) 'Attesa di attivazione Bootloader
         End If
         Dim sRisp As String = AttesaRS232Integer(&HAA, True, TimeOutTx)
         If sRisp.Length > 0 Then 'Ricezione di AAh?
@@ -315,8 +315,8 @@ Partial Public Class frmTrasmetti
             ComRS232.DiscardInBuffer()
             ' The length goes first as two bytes, high then low: 300 bytes are sent as 01h, 2Ch.
             ' The list must stay under 65536 bytes for the high part to fit one byte.
-            ComRS232.Write(CStr(Convert.ToChar(ElencoByte.Count \ 256)))
-            ComRS232.Write(CStr(Convert.ToChar(ElencoByte.Count Mod 256)))
+            ComRS232.Write(Convert.ToChar(ElencoByte.Count \ 256))
+            ComRS232.Write(Convert.ToChar(ElencoByte.Count Mod 256))
             System.Threading.Thread.Sleep(500)
         End If
         Try
@@ -348,7 +348,7 @@ Partial Public Class frmTrasmetti
             ' Set to the total even after a failed echo or a cancellation.
             ValByteTX = ValByteTotali
             If TrasmissioneOK Then
-                Dim sRisp As String = AttesaRS232Stringa(CStr((Convert.ToChar(&H6))), True, 4000)
+                Dim sRisp As String = AttesaRS232Stringa(Convert.ToChar(&H6), True, 4000)
                 ' The wait ends early once 06h arrives, but success needs the reply to begin with
                 ' AAh; a reply starting with 06h fails.
                 If sRisp.Length <= 0 OrElse Asc(sRisp.Substring(0, 1)) <> &HAA Then
