@@ -28,8 +28,6 @@ Module Funzioni_Programma
             Exit Sub
         End If
 
-        Dim LastLanguage As Integer
-        Dim MaxLanguage As Integer
         Dim Stringa As String
         Dim ResKey As Integer
 
@@ -37,11 +35,8 @@ Module Funzioni_Programma
         ' code page or accented text comes out garbled.
         Dim SReader As New System.IO.StreamReader(Path, System.Text.Encoding.Default)
         Try
-            LastLanguage = 0
-            MaxLanguage = 0
             ResKey = 0
             ResourcesLang = New Generic.Dictionary(Of Integer, String)
-            ResourcesLang.Clear()
             Do While SReader.EndOfStream = False
                 Stringa = SReader.ReadLine
                 If Stringa.Length > 0 Then
@@ -258,7 +253,6 @@ Module Funzioni_Programma
         Dim SReader As New System.IO.StreamReader(PathFile, System.Text.Encoding.UTF8)
         Dim Stringa As String
         Dim Posizione As Integer
-        Dim PosizioneVirgola As Integer
         Dim Terminale As String
         Dim N_Elementi As Integer
         Dim Flags As Byte
@@ -393,10 +387,8 @@ Module Funzioni_Programma
                                             Case "DIM_LEDS"
                                                 .Dim_Led = Stringa.Substring(Posizione + 1).ToUpper
                                             Case "KEYS"
-                                                Dim Keys As String
                                                 Dim I As Integer
                                                 Dim J As Integer
-                                                Keys = Stringa.Substring(Posizione + 1).ToUpper
                                                 .Key.Clear()
                                                 Do
                                                     I = 0
@@ -516,7 +508,6 @@ Module Funzioni_Programma
                                             Case "SYS"
                                                 .SysFlag = Stringa.Substring(Posizione + 1).ToUpper
                                             Case "ENCO_INPUTS"
-                                                PosizioneVirgola = Stringa.LastIndexOf(",", 0)
                                                 ' The value is expected to end with a comma and a
                                                 ' single character. Example: "ENCO_INPUTS=I0_7,4"
                                                 ' gives EncoInputs "I0_7" and NumENCO "4". A count
@@ -680,8 +671,6 @@ Module Funzioni_Programma
             If FlgLeggiConfig = False Then
                 If frmTrasmetti.cmbTerminali.Items.Count > 0 Then
                     With frmTrasmetti
-                        Dim NTerm As Integer
-                        NTerm = .cmbTerminali.Items.Count
                         ' A stored index past the end of a shorter list falls back to the first
                         ' terminal.
                         If My.Settings.NomeTerm > .cmbTerminali.Items.Count - 1 Then

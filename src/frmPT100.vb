@@ -102,79 +102,72 @@ Public Class frmPT100
 
                 Dim ErroreRisposta As Integer = 0
                 For J As Integer = 0 To 2
-                    Try
-                        Dim DatoDigit, CommandStr, Cks As String
-                        ' Steps one and three are the same for every command. Only step two
-                        ' carries the Cmd-specific code.
-                        Select Case J
-                            Case 0
-                                CommandStr = "00D00000003" & _
-                                 Convert.ToChar(4)
+                    Dim DatoDigit, CommandStr, Cks As String
+                    ' Steps one and three are the same for every command. Only step two
+                    ' carries the Cmd-specific code.
+                    Select Case J
+                        Case 0
+                            CommandStr = "00D00000003" & _
+                             Convert.ToChar(4)
 
-                            Case 1
+                        Case 1
 
-                                Select Case Cmd
-                                    Case 1
-                                        CommandStr = "00D00000004" & _
-                                        Convert.ToChar(4)
+                            Select Case Cmd
+                                Case 1
+                                    CommandStr = "00D00000004" & _
+                                    Convert.ToChar(4)
 
-                                    Case 2
-                                        CommandStr = "00D00000005" & _
-                                        Convert.ToChar(4)
+                                Case 2
+                                    CommandStr = "00D00000005" & _
+                                    Convert.ToChar(4)
 
-                                    Case Else
-                                        CommandStr = "00D00000006" & _
-                                         Convert.ToChar(4)
+                                Case Else
+                                    CommandStr = "00D00000006" & _
+                                     Convert.ToChar(4)
 
-                                End Select
+                            End Select
 
-                            Case Else
-                                CommandStr = "00D00000000" & _
-                                Convert.ToChar(4)
+                        Case Else
+                            CommandStr = "00D00000000" & _
+                            Convert.ToChar(4)
 
-                        End Select
+                    End Select
 
-                        Cks = frmTrasmetti.CalcolaCheck(CommandStr)
-                        ' Frame is STX, then the command ending in EOT, then checksum, then ETX.
-                        DatoDigit = Convert.ToChar(2) & CommandStr & _
-                            Cks & Convert.ToChar(3)
+                    Cks = frmTrasmetti.CalcolaCheck(CommandStr)
+                    ' Frame is STX, then the command ending in EOT, then checksum, then ETX.
+                    DatoDigit = Convert.ToChar(2) & CommandStr & _
+                        Cks & Convert.ToChar(3)
 
-                        ' Stale bytes would otherwise be read as the reply to this frame.
-                        ComRS232.DiscardInBuffer()
-                        ComRS232.ReadTimeout = 3000
+                    ' Stale bytes would otherwise be read as the reply to this frame.
+                    ComRS232.DiscardInBuffer()
+                    ComRS232.ReadTimeout = 3000
 
-                        ComRS232.Write(DatoDigit)
-                        Dim Ricevuto As String
-                        Ricevuto = String.Empty
-                        Ricevuto = frmTrasmetti.AttesaRS232Stringa(Convert.ToChar(3), False, 2000)
-                        ' An ACK byte anywhere in the reply counts as acknowledgement.
-                        If Ricevuto.Contains(Convert.ToChar(6)) Then
-                            frmWait.lblInfo.Text = "DATA.00 - Step " & (J + 1).ToString & " - OK "
-                            ErroreInvio += 1
-                            ' The retry count is per step, so it restarts after each acknowledged
-                            ' step.
-                            ErroreRisposta = 0
-                            Thread.Sleep(1000)
-                        Else
+                    ComRS232.Write(DatoDigit)
+                    Dim Ricevuto As String = frmTrasmetti.AttesaRS232Stringa(Convert.ToChar(3), False, 2000)
+                    ' An ACK byte anywhere in the reply counts as acknowledgement.
+                    If Ricevuto.Contains(Convert.ToChar(6)) Then
+                        frmWait.lblInfo.Text = "DATA.00 - Step " & (J + 1).ToString & " - OK "
+                        ErroreInvio += 1
+                        ' The retry count is per step, so it restarts after each acknowledged
+                        ' step.
+                        ErroreRisposta = 0
+                        Thread.Sleep(1000)
+                    Else
 
-                            frmWait.lblInfo.Text = ResourcesLang(317) & " DATA.00 - Step " & (J + 1).ToString & " ... n^ " & (ErroreRisposta + 1).ToString
-                            ' Undoes the loop increment so the same step is resent. The fourth
-                            ' consecutive failure aborts with zero acknowledged steps.
-                            J -= 1
-                            ErroreRisposta += 1
-                            '
-                            If ErroreRisposta > 3 Then
-                                ErroreInvio = 0
-                                Exit For
-                            End If
-
+                        frmWait.lblInfo.Text = ResourcesLang(317) & " DATA.00 - Step " & (J + 1).ToString & " ... n^ " & (ErroreRisposta + 1).ToString
+                        ' Undoes the loop increment so the same step is resent. The fourth
+                        ' consecutive failure aborts with zero acknowledged steps.
+                        J -= 1
+                        ErroreRisposta += 1
+                        '
+                        If ErroreRisposta > 3 Then
+                            ErroreInvio = 0
+                            Exit For
                         End If
-                        frmWait.Refresh()
 
-                    Catch ex As Exception
-                        ' A step that fails stops the command, and the handler below reports it.
-                        Throw
-                    End Try
+                    End If
+                    frmWait.Refresh()
+
                     Thread.Sleep(500)
                 Next
                 Thread.Sleep(500)

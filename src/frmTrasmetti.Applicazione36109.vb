@@ -18,7 +18,6 @@ Partial Public Class frmTrasmetti
          'apertura porta seriale
          ComRS232.Open()
          ElencoByte = New List(Of Byte)
-         ElencoByte.Clear()
          pMinAddr = &H0
          pMaxAddr = APPLI_START 'solo applicazione
          'accumulo dei dati da trasmettere
@@ -119,7 +118,6 @@ Partial Public Class frmTrasmetti
          For ik = 1 To 11
             Try
 
-               RispRx = String.Empty
                ' Either &H06 or &H0F counts as ready. An exception while waiting ends the transfer
                ' at once instead of retrying.
                RispRx = AttesaRS232Stringa(Convert.ToChar(&H6), False, TimeOutTx)

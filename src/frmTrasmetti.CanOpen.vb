@@ -257,9 +257,7 @@ LineOK:
             ' in the folder of the application file.
             If My.Settings.AutoCheckPages AndAlso Terminale.Nome.ToUpper.Contains("KS_667") Then
                 FlgTx = 6
-                Dim path As String
-                path = System.IO.Path.GetDirectoryName(NomeFileApply)
-                NomeFilePages = path & "/pages.s20"
+                NomeFilePages = System.IO.Path.GetDirectoryName(NomeFileApply) & "/pages.s20"
                 If FileEsiste(NomeFilePages) Then CheckLoadedPages()
 
             End If

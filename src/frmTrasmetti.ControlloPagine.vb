@@ -31,8 +31,6 @@ Partial Public Class frmTrasmetti
             Dim Lett_S20 As New StreamReader(NomeFilePages, System.Text.Encoding.UTF8)
             Dim F_Pages As New List(Of String)
 
-            F_Pages.Clear()
-
             ' pMaxAddr ends as the line count, and progress (ValByteTotali/ValByteTX) counts
             ' lines, not bytes.
             pMinAddr = 0
@@ -166,7 +164,7 @@ Partial Public Class frmTrasmetti
                     ' and the result is reported through Messaggio, Titolo, FlgOK and FlgClose.
                     If Risposta = String.Empty OrElse Risposta = "Read Error" OrElse Risposta.Length < 8 Then
                         LabelStato = ResourcesLang(112)
-                        Ker_Command("RESET", False, Convert.ToChar(6)).Contains(Convert.ToChar(6))
+                        Ker_Command("RESET", False, Convert.ToChar(6))
                         Termina()
                         Messaggio = ResourcesLang(407)
                         Titolo = ResourcesLang(115)
@@ -196,7 +194,7 @@ Partial Public Class frmTrasmetti
                                              "Read = " & DatiLetti & vbCrLf & _
                                              "File S20 = " & DatiFile
 
-                        Ker_Command("RESET", False, Convert.ToChar(6)).Contains(Convert.ToChar(6))
+                        Ker_Command("RESET", False, Convert.ToChar(6))
 
                         LabelStato = ResourcesLang(112)
                         Termina()
@@ -217,7 +215,7 @@ Partial Public Class frmTrasmetti
 
             ValByteTX = pMaxAddr
 
-            Ker_Command("RESET", False, Convert.ToChar(6)).Contains(Convert.ToChar(6))
+            Ker_Command("RESET", False, Convert.ToChar(6))
 
             If FlgAnnulla Then Throw New ApplicationException(ResourcesLang(316))
 
@@ -241,7 +239,7 @@ Partial Public Class frmTrasmetti
 
             ' Cancellation arrives here as ApplicationException, and the terminal is sent RESET
             ' before closing. The general Catch below ends without sending RESET.
-            Ker_Command("RESET", False, Convert.ToChar(6)).Contains(Convert.ToChar(6))
+            Ker_Command("RESET", False, Convert.ToChar(6))
 
             Termina()
 

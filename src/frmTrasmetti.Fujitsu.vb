@@ -292,13 +292,13 @@ Partial Public Class frmTrasmetti
                 ' i reaches 50 before 51, so at most 49 waits of TimeOutTx each are
                 ' made before the erase counts as failed.
                 If i >= 50 Then
-                    ris = False
+                    Ris = False
                     Exit For
                 End If
 
                 Risposta = AttesaRS232Stringa("OK", True, TimeOutTx)
                 If Risposta.Contains("OK") Then
-                    ris = True
+                    Ris = True
                     Exit For
                 End If
 
@@ -311,7 +311,7 @@ Partial Public Class frmTrasmetti
 
         Next
 
-        Return ris
+        Return Ris
 
     End Function
 
@@ -319,7 +319,6 @@ Partial Public Class frmTrasmetti
         Dim FileSys As New StreamReader(NomeFileSys, Encoding.UTF8)
         Dim lines As New List(Of String)
         Dim risposta As String
-        lines.Clear()
 
         pMinAddr = 0
         pMaxAddr = 0

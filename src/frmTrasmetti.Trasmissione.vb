@@ -130,10 +130,8 @@ Partial Public Class frmTrasmetti
                             LabelStato = ResourcesLang(314)  'Attesa Applicazione
                             System.Threading.Thread.Sleep(9000)
                             If Terminale.Plc Then
-                                Dim Work As String
                                 ' pages.s20 is taken from the folder of the application file.
-                                Work = System.IO.Path.GetDirectoryName(NomeFileApply)
-                                NomeFilePages = Work & "/pages.s20"
+                                NomeFilePages = System.IO.Path.GetDirectoryName(NomeFileApply) & "/pages.s20"
                             Else
                                 NomeFilePages = WorkDirectory & "/pages.s20"
                             End If
@@ -259,7 +257,6 @@ Partial Public Class frmTrasmetti
         ComRS232.RtsEnable = False
         ComRS232.ReadTimeout = 1000
         Dim Risp As Boolean = False
-        Dim TimeOutOk As Integer = 0
         ' Up to 10 tries, each sending 00h and waiting TimeOutTx ms for 00h back. The seconds
         ' shown are the try number, which matches real time only when TimeOutTx is about 1000.
         For J As Byte = 1 To 10
@@ -301,8 +298,6 @@ Partial Public Class frmTrasmetti
     End Function
 
     Private Function Load_Boot() As Boolean
-        ElencoByte = New List(Of Byte)
-        ElencoByte.Clear()
         LabelStato = ResourcesLang(311)  'Load File BOOT.INI
         ElencoByte = CreaListaBootIni()
         ValByteTX = 0
@@ -367,8 +362,6 @@ Partial Public Class frmTrasmetti
         ValByteTX = 0
         ValByteTotali = 0
         If Not FileEsiste(NomeFileTx) Then Return False
-        ElencoByte = New List(Of Byte)
-        ElencoByte.Clear()
         ElencoByte = CreaListaFromFile(NomeFileTx)
         ValByteTX = 0
         ' The total includes the padding. Blocks start every DimPack bytes from pMinAddr up to
@@ -500,7 +493,6 @@ Partial Public Class frmTrasmetti
             pMinAddr = Integer.MaxValue
             pMaxAddr = 0
 
-            ListaDep.Clear()
             If BootArray.Count > 0 Then
                 For I As Integer = 0 To BootArray.Count - 1
                     ' Only S1 and S2 lines contribute. A line shorter than two characters makes
@@ -541,7 +533,6 @@ Partial Public Class frmTrasmetti
         Try
             pMinAddr = Integer.MaxValue
             pMaxAddr = 0
-            ListaDep.Clear()
             FileS20 = New StreamReader(NomeFileTx, System.Text.Encoding.UTF8)
             While Not FileS20.EndOfStream
                 FileLine = FileS20.ReadLine
