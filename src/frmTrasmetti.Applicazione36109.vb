@@ -232,7 +232,7 @@ Partial Public Class frmTrasmetti
       Dim AddressTmp As Integer
       Dim Lung As Integer
       Dim Dati As String
-      'Account for the number lunghezza
+      'Lunghezza del record
       Lung = Convert.ToInt32(Line.Substring(2, 2), 16)
       If FlgS20 Then
          AddressTmp = Convert.ToInt32(Line.Substring(4, 6), 16)
@@ -250,7 +250,7 @@ Partial Public Class frmTrasmetti
       If pMaxAddr < AddressTmp Then
          pMaxAddr = AddressTmp
       End If
-      'Account for the address e the data
+      'Indirizzo e dati
       If FlgS20 Then
          ' S2 has a 3-byte address and S1 a 2-byte one, so the data starts at character 10 or 8.
          Dati = Line.Substring(10, (Lung - 4) * 2)  ' - 4(cksum+addr2byte) tolto size cks 2 address.

@@ -3,20 +3,6 @@ Imports System.Threading
 Partial Public Class frmTrasmetti
     Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
 
-#Region "Variabili - Costanti -Properties"
-
-#Region "Variabili - Costanti"
-
-
-    'Programma
-
-
-#End Region
-
-
-#End Region
-
-
 #Region "FUNZIONI"
   
 

@@ -1,15 +1,8 @@
-#Region "Imports"
-
 Imports System.IO
 Imports LogicLoader.Variabili_Costanti
-#End Region
 
 Partial Public Class frmTrasmetti
     Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
-
-    'Controlli
-
-    'Definizione costanti
 
     'Costanti di ritardo
 

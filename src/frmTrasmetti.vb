@@ -1,10 +1,3 @@
-Imports System.IO.Ports
-Imports System.Threading
-Imports System.Threading.Timer
-Imports System.ComponentModel
-Imports System.Object
-Imports System.String
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmTrasmetti
     Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
