@@ -171,7 +171,7 @@ Partial Public Class frmTrasmetti
             End If
             ' Page offsets follow the 32768 application bytes, e.g. the last block gives 32640 +
             ' 32768 = 65408.
-            ValByteTX = (Addr16 - pMinAddr) + 32768
+            ValByteTX = (Addr16 - pMinAddr) + APPLI_LEN
             Indirizzo += LOAD_LEN
          Next
 
@@ -281,7 +281,7 @@ Partial Public Class frmTrasmetti
 
       DatOk = False
       ' Holds 4 address bytes plus up to 129 data bytes, so DimPack must not exceed 129.
-      Dim BufRS232(4 + 128) As Byte 'modificato in accordo al nuovo invio: 2019
+      Dim BufRS232(4 + LOAD_LEN) As Byte 'modificato in accordo al nuovo invio: 2019
 
       ' The address is sent as 4 big-endian bytes, e.g. &H18000 becomes "00018000", which gives 00
       ' 01 80 00.
