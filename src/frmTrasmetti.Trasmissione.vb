@@ -142,16 +142,16 @@ Partial Public Class frmTrasmetti
             End If
 
 
-        Catch Err As System.ApplicationException
+        Catch exApp As System.ApplicationException
             Termina()
             Messaggio = ResourcesLang(316) 'Operazione annullata dall'utente
             Titolo = ResourcesLang(191) 'Informazione di sistema
             FlgOK = False
             FlgClose = True
 
-        Catch Err As Exception
+        Catch ex As Exception
             Termina()
-            Messaggio = Err.Message
+            Messaggio = ex.Message
             Titolo = ResourcesLang(112) 'Errore del Sistema
             FlgOK = False
             FlgClose = True
@@ -204,9 +204,9 @@ Partial Public Class frmTrasmetti
                 Variabili_Costanti.FlgOK = True
                 Variabili_Costanti.FlgClose = True
             End If
-        Catch Err As Exception
+        Catch ex As Exception
             Termina()
-            Messaggio = Err.Message
+            Messaggio = ex.Message
             Titolo = ResourcesLang(112) 'Errore del Sistema
             FlgOK = False
             FlgClose = True
